@@ -268,9 +268,9 @@ Public Class LogViewer
         Dim strSetLine As String
 
         Try
-            ' Encoding.Default is the system ANSI code page, so the log files are expected in that
-            ' encoding. An open failure returns 0 and counts as a read error.
-            objinfile = New System.IO.StreamReader(strLogFile, System.Text.Encoding.Default)
+            ' NotifyLog writes the files in code page 932, so they are read in the same encoding.
+            ' An open failure returns 0 and counts as a read error.
+            objinfile = New System.IO.StreamReader(strLogFile, System.Text.Encoding.GetEncoding(932))
         Catch ex As Exception
             Return 0
         End Try

@@ -397,7 +397,7 @@ Public Class Main
                     ' as the marker. The shell holds balloon text in a 256-character field.
                     Common.replaceString(balloontiptext, 250, "・・・")
                     SetCreateBalloon("I", balloontiptext)
-                    MainIcon.ShowBalloonTip(30000)
+                    ShowBalloon(30000)
                 Else
                     createBalloonText(balloontiptext, htNotify.Count)
                     Common.replaceString(balloontiptext, 250, "・・・")
@@ -847,8 +847,7 @@ Public Class Main
             Dim msg As String = errCode & "：" & errMsg 'メッセージ処理
             SetCreateBalloon("E", msg) 'バルーンツールチップの表示設定をする
             If (String.Compare(SetupFile.PopupNotify.ToString(), "True", True) = 0) Then
-                MainIcon.ShowBalloonTip(3000)
-                Application.DoEvents()
+                ShowBalloon(3000)
             End If
 
         Catch ex As Exception
@@ -879,7 +878,8 @@ Public Class Main
         Try
             '初期設定処理
             If Initialize() = False Then
-                Application.Exit()
+                ' The close is posted, so it runs once Application.Run pumps the form's message loop.
+                Me.BeginInvoke(New FormCloseDelegate(AddressOf FormClose))
                 Exit Sub
             End If
 
@@ -897,7 +897,7 @@ Public Class Main
 
         Catch ex As Exception
             Common.GetMessage("Emsg_9999", ex.Message)          'システムエラーが発生しました。「%S」管理者に問い合わせてください。
-            Application.Exit()
+            Me.BeginInvoke(New FormCloseDelegate(AddressOf FormClose))
             Exit Sub
 
         End Try
@@ -1449,6 +1449,19 @@ Public Class Main
             ErrorProcess("", "9999", Common.GetLogMessage("9999"), "(SetCreateBalloon)" & ex.Message)
 
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' バルーンチップをUIスレッドで表示するデリゲート処理
+    ''' </summary>
+    Public Delegate Sub ShowBalloonDelegate(ByVal timeout As Integer)
+    Private Sub ShowBalloon(ByVal timeout As Integer)
+        If Me.InvokeRequired Then
+            Me.Invoke(New ShowBalloonDelegate(AddressOf ShowBalloon), New Object() {timeout})
+        Else
+            MainIcon.ShowBalloonTip(timeout)
+            Application.DoEvents()
+        End If
     End Sub
 
     ''' <summary>

@@ -103,7 +103,7 @@ Public Class SetUp
 
             ' DialogResult is set before closing so that a ShowDialog caller sees Cancel.
             DialogResult = Windows.Forms.DialogResult.Cancel
-            setDisp.Close()
+            Me.Close()
         Catch ex As Exception
             Call GetSystemError("btCancel_Click", ex)
         End Try
@@ -135,7 +135,7 @@ Public Class SetUp
                 DialogResult = Windows.Forms.DialogResult.OK
                 ' The form closes only after every key has been written. If any write fails, the
                 ' dialog remains open.
-                setDisp.Close()
+                Me.Close()
             End If
 
         Catch ex As Exception
