@@ -139,10 +139,11 @@ Public Class SoundNotify
     Private Function PlaySound(ByVal soundFile As String) As Boolean
 
         ' Background mode returns without waiting for the sound to finish, so a long file does not
-        ' hold up the caller.
+        ' hold up the caller. The file is read here first, so a missing file fails in this Try
+        ' instead of on the player's own thread.
         Try
             ' 再生ファイル数値
-            My.Computer.Audio.Play(soundFile, AudioPlayMode.Background)
+            My.Computer.Audio.Play(IO.File.ReadAllBytes(soundFile), AudioPlayMode.Background)
 
         Catch ex As Exception
             ErrorInfo = "(PlaySound)" + ex.Message
