@@ -64,7 +64,8 @@ Public Class MainFormTests
         Dim watched = WatchNewFolder("PopupNotify", "True")
         Dim running = StartMain()
         Dim shown = False
-        running.Ui.OnTick = Sub(f) shown = shown OrElse (f.GetType().Name = "BalloonWindow" AndAlso f.Visible)
+        ' A window is drawn only by the thread that pumps its messages: the balloon must belong to the UI thread.
+        running.Ui.OnTick = Sub(f) shown = shown OrElse (f.GetType().Name = "BalloonWindow" AndAlso f.Visible AndAlso Not f.InvokeRequired)
         Try
             File.WriteAllText(Path.Combine(watched, "a.pdf"), "stored")
             Assert.True(WaitFor(Function() shown, 40), "no balloon was shown")
