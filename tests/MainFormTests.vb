@@ -124,6 +124,8 @@ Public Class MainFormTests
                              viewer.btClose.PerformClick()
                              Return True
                          End Function)
+            ' The viewer is modal: the tray menu is back once it has closed.
+            Assert.True(WaitFor(Function() running.OnUi(Function() running.Form.ContextMainMenu.Enabled), 10))
         Finally
             running.Close()
         End Try
@@ -133,9 +135,7 @@ Public Class MainFormTests
     Public Sub ConfirmedExitEndsTheProgramWithItsClosingLine()
         WatchNewFolder()
         Dim running = StartMain()
-        running.Ui.Answer = DialogResult.Yes
-        running.Click(Function() running.Form.CnISNClose)
-        Assert.True(running.Ui.Wait(30), "the program did not end")
+        running.Close()
         Assert.Equal({"ファイル格納通知ツールを終了しますか？"}, running.Ui.Messages)
         Assert.Contains("ファイル格納通知ツールが終了しました。,(Main_FormClosing)", ReadLog(TraceLog))
     End Sub

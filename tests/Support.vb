@@ -5,44 +5,62 @@ Imports System.Threading
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' Runs forms on a thread of their own with a message loop. Every message box that opens there is
-''' answered with Answer and its text kept in Messages, so that no test waits for a click. OnTick
-''' sees every other open form on each tick.
+''' Runs forms on the one UI thread that every test shares, with a message loop. Every message box
+''' that opens there is answered with Answer and its text kept in Messages, so that no test waits
+''' for a click. OnTick sees every other open form on each tick.
 ''' </summary>
+''' <remarks>
+''' Under Mono a window belongs to the thread that made it, and Application.Exit, which the main
+''' form calls as it closes, closes the windows of every thread: a window left by a thread that has
+''' ended hangs it. So the forms of all tests run on one thread, as the program's run on its main one.
+''' </remarks>
 Friend Class UiThread
     Public ReadOnly Messages As New List(Of String)
     Public Answer As DialogResult = DialogResult.OK
     Public OnTick As Action(Of Form)
-    Private thread As Thread
+    Private Shared ReadOnly Work As New Concurrent.BlockingCollection(Of Action)
+    Private Shared ReadOnly Runner As Thread = StartRunner()
+    Private ReadOnly ended As New ManualResetEventSlim()
     Private failure As Exception
 
-    Public Sub Start(body As Action)
-        thread = New Thread(Sub()
-                                Dim timer As New Windows.Forms.Timer With {.Interval = 200}
-                                AddHandler timer.Tick, AddressOf Tick
-                                timer.Start()
-                                Try
-                                    body()
-                                Catch ex As Exception
-                                    failure = ex
-                                Finally
-                                    timer.Dispose()
-                                End Try
-                            End Sub)
+    Private Shared Function StartRunner() As Thread
+        Dim thread As New Thread(Sub()
+                                     For Each body In Work.GetConsumingEnumerable()
+                                         body()
+                                     Next
+                                 End Sub) With {.IsBackground = True}
         thread.SetApartmentState(ApartmentState.STA)
         thread.Start()
+        Return thread
+    End Function
+
+    Public Sub Start(body As Action)
+        ended.Reset()
+        Work.Add(Sub()
+                     Dim timer As New Windows.Forms.Timer With {.Interval = 200}
+                     AddHandler timer.Tick, AddressOf Tick
+                     timer.Start()
+                     Try
+                         body()
+                     Catch ex As Exception
+                         failure = ex
+                     Finally
+                         timer.Dispose()
+                         ended.Set()
+                     End Try
+                 End Sub)
     End Sub
 
-    ''' <summary>True when the thread ended within the time; its exception is thrown here.</summary>
+    ''' <summary>True when the body ended within the time; its exception is thrown here.</summary>
     Public Function Wait(seconds As Integer) As Boolean
-        Dim ended = thread.Join(seconds * 1000)
+        Dim done = ended.Wait(seconds * 1000)
         If failure IsNot Nothing Then Throw New Exception("UI thread: " & failure.ToString(), failure)
-        Return ended
+        Return done
     End Function
 
     Public Sub Run(body As Action, Optional seconds As Integer = 60)
         Start(body)
-        Assert.True(Wait(seconds), "the UI thread did not end")
+        Assert.True(Wait(seconds), "the forms did not end")
     End Sub
 
     Private Sub Tick(sender As Object, e As EventArgs)
@@ -83,16 +101,15 @@ Friend Class RunningMain
         Form.BeginInvoke(New MethodInvoker(Sub() item().PerformClick()))
     End Sub
 
-    ''' <summary>Hides the icon and closes the form, as Main.FormClose does.</summary>
+    ''' <summary>
+    ''' Ends the program from its menu, confirmed, as the user does: a scan that is running closes
+    ''' the form as it ends, so no scan is left behind.
+    ''' </summary>
     Public Sub Close()
-        If Not Form.IsDisposed Then
-            Form.Invoke(New MethodInvoker(Sub()
-                                              Form.TimerFolderPolling.Enabled = False
-                                              Form.MainIcon.Visible = False
-                                              Form.Close()
-                                          End Sub))
-        End If
-        Assert.True(Ui.Wait(30), "the program did not end")
+        Ui.Answer = DialogResult.Yes
+        Click(Function() Form.CnISNClose)
+        Assert.True(Ui.Wait(60), "the program did not end; its trace log:" & vbLf &
+                    ReadLog(Common.GetMyDocPath() & "\Log\ISN_" & Today() & ".log"))
     End Sub
 End Class
 
