@@ -297,7 +297,7 @@ Public Class Main
             ' passes notify every new file.
             flgFirstObserve = False
             flgObserveStatus = False
-            ' Exit was asked for while this scan ran. ISNClose_Click skips Me.Close in that case,
+            ' Exit was asked for while this scan ran. ISNClose_Click skips FormClose in that case,
             ' so the form is closed from here.
             If (flgStopObserve = 2) Then
                 FormClose()
@@ -1135,7 +1135,7 @@ Public Class Main
 
                 '監視処理を行っていない場合、アプリケーション終了
                 If flgObserveStatus = False Then
-                    Me.Close()
+                    FormClose()
                 End If
             End If
 

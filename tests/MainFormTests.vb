@@ -137,6 +137,8 @@ Public Class MainFormTests
         Dim running = StartMain()
         running.Close()
         Assert.Equal({"ファイル格納通知ツールを終了しますか？"}, running.Ui.Messages)
+        ' An icon left in the tray is taken out by its finalizer as the process ends; under Mono that hangs or fails.
+        Assert.False(running.Form.MainIcon.Visible)
         Assert.Contains("ファイル格納通知ツールが終了しました。,(Main_FormClosing)", ReadLog(TraceLog))
     End Sub
 End Class

@@ -25,7 +25,8 @@ Public Class ProgramProcessTests
         Dim notify = Path.Combine(AppFolder(home), "Log", "ISN_Notify_" & Today() & ".log")
         Using program = StartProgram(home)
             Try
-                Assert.True(WaitFor(Function() ReadLog(trace).Contains("フォルダ監視処理終了"), 60), "no first scan")
+                Assert.True(WaitFor(Function() ReadLog(trace).Contains("フォルダ監視処理終了"), 60),
+                            "no first scan" & If(program.HasExited, "; the program ended with " & program.ExitCode, ""))
                 File.WriteAllText(Path.Combine(watched, "new.pdf"), "stored")
                 File.WriteAllText(Path.Combine(watched, "note.txt"), "stored")
                 Assert.True(WaitFor(Function() ReadLog(notify).Contains("," & watched & ",new.pdf"), 45), ReadLog(notify))
@@ -33,7 +34,7 @@ Public Class ProgramProcessTests
                 Assert.DoesNotContain("before.pdf", ReadLog(notify))
                 Assert.DoesNotContain("note.txt", ReadLog(notify))
             Finally
-                program.Kill()
+                If Not program.HasExited Then program.Kill()
             End Try
         End Using
     End Sub
@@ -64,7 +65,7 @@ Public Class ProgramProcessTests
                 Assert.Equal("5", Setting(config, "FolderPollingInterval"))
                 Assert.Equal("120", Setting(config, "Log.SaveDay"))
             Finally
-                program.Kill()
+                If Not program.HasExited Then program.Kill()
             End Try
         End Using
     End Sub
