@@ -18,20 +18,21 @@ Friend Class UiThread
     Public ReadOnly Messages As New List(Of String)
     Public Answer As DialogResult = DialogResult.OK
     Public OnTick As Action(Of Form)
-    Private Shared ReadOnly Work As New Concurrent.BlockingCollection(Of Action)
-    Private Shared ReadOnly Runner As Thread = StartRunner()
+    Private Shared ReadOnly Work As Concurrent.BlockingCollection(Of Action) = StartRunner()
     Private ReadOnly ended As New ManualResetEventSlim()
     Private failure As Exception
 
-    Private Shared Function StartRunner() As Thread
+    ''' <summary>Starts the shared UI thread, which runs the bodies put in the returned queue one by one.</summary>
+    Private Shared Function StartRunner() As Concurrent.BlockingCollection(Of Action)
+        Dim queue As New Concurrent.BlockingCollection(Of Action)
         Dim thread As New Thread(Sub()
-                                     For Each body In Work.GetConsumingEnumerable()
+                                     For Each body In queue.GetConsumingEnumerable()
                                          body()
                                      Next
                                  End Sub) With {.IsBackground = True}
         thread.SetApartmentState(ApartmentState.STA)
         thread.Start()
-        Return thread
+        Return queue
     End Function
 
     Public Sub Start(body As Action)
