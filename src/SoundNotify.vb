@@ -140,10 +140,11 @@ Public Class SoundNotify
 
         ' Background mode returns without waiting for the sound to finish, so a long file does not
         ' hold up the caller. The file is read here first, so a missing file fails in this Try
-        ' instead of on the player's own thread.
+        ' instead of on the player's own thread. The bytes go in a stream that nothing closes,
+        ' since the player may load the sound from it after Play has returned.
         Try
             ' 再生ファイル数値
-            My.Computer.Audio.Play(IO.File.ReadAllBytes(soundFile), AudioPlayMode.Background)
+            My.Computer.Audio.Play(New IO.MemoryStream(IO.File.ReadAllBytes(soundFile)), AudioPlayMode.Background)
 
         Catch ex As Exception
             ErrorInfo = "(PlaySound)" + ex.Message

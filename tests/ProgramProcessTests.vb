@@ -14,13 +14,27 @@ Public Class ProgramProcessTests
         Return Path.Combine(home, "Example Corp", "iRSendNotify")
     End Function
 
+    ''' <summary>A short silent 8 kHz mono 16-bit PCM .wav.</summary>
+    Private Shared Sub WriteWave(file As String)
+        Dim data = New Byte(1599) {}
+        Using w As New BinaryWriter(IO.File.Create(file))
+            w.Write(Text.Encoding.ASCII.GetBytes("RIFF")) : w.Write(36 + data.Length)
+            w.Write(Text.Encoding.ASCII.GetBytes("WAVEfmt ")) : w.Write(16) : w.Write(CShort(1)) : w.Write(CShort(1)) : w.Write(8000) : w.Write(16000)
+            w.Write(CShort(2)) : w.Write(CShort(16))
+            w.Write(Text.Encoding.ASCII.GetBytes("data")) : w.Write(data.Length) : w.Write(data)
+        End Using
+    End Sub
+
     <Fact>
-    Public Sub NewFileOfTheWatchedTypeIsNotifiedButFilesThereAtStartAndOtherTypesAreNot()
+    Public Sub NewFileOfTheWatchedTypeIsNotifiedWithItsSoundButFilesThereAtStartAndOtherTypesAreNot()
         Dim home = NewFolder(), watched = NewFolder()
         File.WriteAllText(Path.Combine(watched, "before.pdf"), "there at start")
+        Dim wave = Path.Combine(home, "arrival.wav")
+        WriteWave(wave)
         WriteSettings(Path.Combine(AppFolder(home), "CyraRen.exe.config"),
                       "Folder.FromPath1", watched, "Folder.Enabled1", "True", "FolderPollingInterval", "10",
-                      "FilePollingInterval", "1", "PollingFileType", "PDF", "Log.Level", "1")
+                      "FilePollingInterval", "1", "PollingFileType", "PDF", "Log.Level", "1",
+                      "Send.Sound", "True", "Send.SoundType", "1", "Send.SoundFile", wave)
         Dim trace = Path.Combine(AppFolder(home), "Log", "ISN_" & Today() & ".log")
         Dim notify = Path.Combine(AppFolder(home), "Log", "ISN_Notify_" & Today() & ".log")
         Using program = StartProgram(home)
@@ -31,6 +45,11 @@ Public Class ProgramProcessTests
                 File.WriteAllText(Path.Combine(watched, "note.txt"), "stored")
                 Assert.True(WaitFor(Function() ReadLog(notify).Contains("," & watched & ",new.pdf"), 45), ReadLog(notify))
                 Assert.True(WaitFor(Function() ReadLog(trace).Contains("対象外ファイル：" & Path.Combine(watched, "note.txt")), 30))
+                File.WriteAllText(Path.Combine(watched, "later.pdf"), "stored after the sound")
+                Assert.True(WaitFor(Function() ReadLog(notify).Contains("," & watched & ",later.pdf"), 45),
+                            "no line after the sound" & If(program.HasExited, "; the program ended with " & program.ExitCode, ""))
+                Assert.False(program.HasExited)
+                Assert.DoesNotContain(",2003,", ReadLog(trace))
                 Assert.DoesNotContain("before.pdf", ReadLog(notify))
                 Assert.DoesNotContain("note.txt", ReadLog(notify))
             Finally
