@@ -839,7 +839,7 @@ Public Class Main
             ' 戻り値（True/False）評価
             If resnotify = False Then
                 ' False：外部ファイル再生エラー
-                JobLog.GetInstance().WriteErrorLog(fileName, "2003", Common.GetLogMessage("2003", SetupFile.SendSoundFile), "")
+                JobLog.GetInstance().WriteErrorLog(fileName, "2003", Common.GetLogMessage("2003", SetupFile.ErrorSoundFile), "")
             End If
 
             ' Errors are flagged with "E", so the tray blinks the error icons. The balloon pops up

@@ -75,12 +75,17 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
-    Public Sub AWatchedFolderThatIsGoneIsLoggedAndStopsMonitoring()
-        Dim watched = WatchNewFolder()
+    Public Sub AWatchedFolderThatIsGoneIsLoggedWithItsSoundAndStopsMonitoring()
+        Dim sound = Path.Combine(NewFolder(), "error.wav")
+        File.WriteAllText(sound, "")
+        Dim watched = WatchNewFolder("Error.Sound", "True", "Error.SoundType", "1", "Error.SoundFile", sound)
         Dim running = StartMain()
         Try
+            File.Delete(sound)
             Directory.Delete(watched)
             Assert.True(WaitFor(Function() ReadLog(TraceLog).Contains(",,1001,指定された監視フォルダが存在しません。"), 30))
+            Assert.True(WaitFor(Function() ReadLog(TraceLog).Contains(",,2003,"), 10))
+            Assert.Contains(",,2003,サウンド再生でエラーが発生しました。(" & sound & ")", ReadLog(TraceLog))
             Assert.True(WaitFor(Function() running.OnUi(Function() running.Form.CnISNStop.Checked AndAlso
                                                                    Not running.Form.CnISNStart.Checked), 10))
             Dim scans = Function() Text.RegularExpressions.Regex.Matches(ReadLog(TraceLog), "フォルダ監視処理開始").Count
