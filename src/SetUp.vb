@@ -207,6 +207,7 @@ Public Class SetUp
                 Call Me.ShowFolderList()
 
             End If
+            setFolderDisp.Dispose()
 
             'リスト一覧選択クリア
             lvwFolderList.SelectedItems.Clear()
@@ -244,14 +245,14 @@ Public Class SetUp
 
             selIndex = 0
 
-            ' The selected row index is used directly as the arrFolderList index.
-            selIndex = lvwFolderList.SelectedItems(0).Index
+            ' The row's Tag holds its arrFolderList index; SetFolder compares against the row index.
+            selIndex = CInt(lvwFolderList.SelectedItems(0).Tag)
 
             folderInfoSet = CType(arrFolderList.Item(selIndex), FolderInfo)
 
             setFolderDisp.FolderPath = folderInfoSet.FolderFromPath
             setFolderDisp.Message = folderInfoSet.FolderMessage
-            setFolderDisp.SelectIndex = selIndex
+            setFolderDisp.SelectIndex = lvwFolderList.SelectedItems(0).Index
 
             'フォルダ設定画面起動
             dgRet = setFolderDisp.ShowDialog()
@@ -275,6 +276,7 @@ Public Class SetUp
                 Call Me.ShowFolderList()
 
             End If
+            setFolderDisp.Dispose()
 
             'リストの一覧クリア
             lvwFolderList.SelectedItems.Clear()
@@ -311,7 +313,7 @@ Public Class SetUp
 
                 selIndex = 0
 
-                selIndex = lvwFolderList.SelectedItems(0).Index
+                selIndex = CInt(lvwFolderList.SelectedItems(0).Tag)
 
                 ' Removing an entry shifts every later entry down one index. Folder keys are
                 ' written by position, so their numbered keys in the file shift with them on save.
@@ -514,12 +516,25 @@ Public Class SetUp
 
                 lvwItem.Text = fInfo.FolderFromPath
                 lvwItem.SubItems.Add(fInfo.FolderMessage)
+                lvwItem.Tag = arrFolderList.IndexOf(fInfo)
 
                 Me.lvwFolderList.Items.Add(lvwItem)
             Next
 
         Catch ex As Exception
             Call GetSystemError("ShowFolderList", ex)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' フォルダ一覧のチェック変更時
+    ''' </summary>
+    ''' <remarks>The flag goes to arrFolderList at once, so a list rebuilt by add, change or delete keeps it.</remarks>
+    Private Sub lvwFolderList_ItemChecked(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemCheckedEventArgs) Handles lvwFolderList.ItemChecked
+        Try
+            CType(arrFolderList.Item(CInt(e.Item.Tag)), FolderInfo).FolderEnabled = If(e.Item.Checked, "True", "False")
+        Catch ex As Exception
+            Call GetSystemError("lvwFolderList_ItemChecked", ex)
         End Try
     End Sub
 
@@ -779,6 +794,8 @@ Public Class SetUp
             End If
         Catch ex As Exception
             Throw ex
+        Finally
+            objBrowser.Dispose()
         End Try
     End Sub
 
@@ -824,15 +841,14 @@ Public Class SetUp
                 End If
 
                 fInfo = Nothing
-                ' Row i of the list view is read as arrFolderList index i. This holds only while
-                ' the list view shows every entry of arrFolderList, in the same order.
-                fInfo = CType(arrFolderList.Item(i), FolderInfo)
+                ' The row's Tag holds its arrFolderList index, since rows for empty paths are skipped.
+                fInfo = CType(arrFolderList.Item(CInt(folder.Tag)), FolderInfo)
 
                 If IsNothing(fInfo) Then
                     fInfo.FolderEnabled = ""
                 Else
-                    ' The row check box is the only place the user edits the enabled flag. Copying
-                    ' it into arrFolderList here is what gets it saved, so ChkInput must run
+                    ' The row check box is the only place the user edits the enabled flag.
+                    ' ItemChecked keeps arrFolderList in step, and it is copied once more here
                     ' before SetConfigFile.
                     If folder.Checked Then
                         fInfo.FolderEnabled = "True"

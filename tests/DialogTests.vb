@@ -48,8 +48,10 @@ Public Class DialogTests
     Public Sub OptionsShowTheFileAndOkWritesTheChangesAndTheAddedFolder()
         Dim docs = CleanDocuments()
         Dim config = docs & "\" & Constant.FILE_CONFIG_NAME
-        Dim first = NewFolder(), added = NewFolder()
+        Dim first = NewFolder(), added = NewFolder(), third = NewFolder()
+        ' The second slot is empty, so the file's third folder is the list's second row.
         WriteSettings(config, "Folder.FromPath1", first, "Folder.Enabled1", "True", "Folder.Message1", "一番目",
+                      "Folder.FromPath3", third, "Folder.Enabled3", "True", "Folder.Message3", "三番目",
                       "FolderPollingInterval", "20")
         Dim ui As New UiThread With {.OnTick = Sub(f)
                                                    Dim folder = TryCast(f, SetFolder)
@@ -59,6 +61,7 @@ Public Class DialogTests
                                                        folder.btOk.PerformClick()
                                                    End If
                                                End Sub}
+        ui.Answer = DialogResult.Yes
         Dim shownInterval As String = Nothing, result As DialogResult
         ui.Run(Sub()
                    Dim sf As New SetupFile()
@@ -68,20 +71,25 @@ Public Class DialogTests
                                                 shownInterval = dialog.txFolderPollingTime.Text
                                                 dialog.txFolderPollingTime.Text = "45"
                                                 dialog.txLogSaveDay.Text = "7"
+                                                dialog.lvwFolderList.Items(0).Checked = False
+                                                dialog.lvwFolderList.Items(1).Selected = True
+                                                dialog.btDelete.PerformClick()
                                                 dialog.btAdd.PerformClick()
                                                 dialog.btSetUp.PerformClick()
                                             End Sub
                    result = dialog.ShowDialog()
                End Sub)
-        Assert.Empty(ui.Messages)
+        Assert.Equal({"監視フォルダを削除します。よろしいですか？"}, ui.Messages)
         Assert.Equal("20", shownInterval)
         Assert.Equal(DialogResult.OK, result)
         Assert.Equal("45", Setting(config, "FolderPollingInterval"))
         Assert.Equal("7", Setting(config, "Log.SaveDay"))
         Assert.Equal(first, Setting(config, "Folder.FromPath1"))
+        Assert.Equal("False", Setting(config, "Folder.Enabled1"))
         Assert.Equal(added, Setting(config, "Folder.FromPath2"))
         Assert.Equal("追加したフォルダ", Setting(config, "Folder.Message2"))
         Assert.Equal("True", Setting(config, "Folder.Enabled2"))
+        Assert.Equal("", Setting(config, "Folder.FromPath3"))
     End Sub
 
     <Fact>
