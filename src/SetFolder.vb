@@ -113,6 +113,8 @@ Public Class SetFolder
 
         Catch ex As Exception
             Throw ex
+        Finally
+            fbd.Dispose()
         End Try
     End Sub
 
