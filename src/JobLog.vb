@@ -283,11 +283,10 @@ Public Class JobLog
             ' 検索文字列に該当するファイルの数だけ実行
             For Each logPath In Directory.GetFiles(Me.LogFolder, LOG_SEARCH)
                 ' 日付が8桁入っているものがターゲットなので それ意外のファイルは飛ばす
-                pos = Me.LogFolder.Length + LOG_TOP_NAME.Length + 1
-                ' The offset assumes exactly one backslash between LogFolder and the file name.
-                ' Example: with LogFolder C:\Log (6 chars), pos = 6+4+1 = 11, and ISN_yyyyMMdd.log
-                ' gives length 11+8+4 = 23. Names with extra characters fail this test and are
-                ' never deleted.
+                pos = logPath.Length - Path.GetFileName(logPath).Length + LOG_TOP_NAME.Length
+                ' pos is where the date starts, after the folder, its separator and "ISN_".
+                ' Example: C:\Log\ISN_yyyyMMdd.log gives pos = 7+4 = 11 and length 11+8+4 = 23.
+                ' Names with extra characters fail this test and are never deleted.
                 If logPath.Length.Equals(pos + 8 + 4) = True Then
                     fileDate = logPath.Substring(pos, 8)
                     If Common.ChkDate(fileDate) = True Then

@@ -265,8 +265,7 @@ SetEnd:
         '初期処理
         '**************************************************
         Try
-            ' Produces folder\ISN_Notify_yyyyMMdd.log. DeleteLog's length arithmetic assumes the
-            ' folder has no trailing separator.
+            ' Produces folder\ISN_Notify_yyyyMMdd.log.
             logFilePath = New StringBuilder("")
             logFilePath.Append(Me.NotifyLogFolder)
             logFilePath.Append("\")
@@ -311,7 +310,7 @@ SetEnd:
 
                 ' The date starts right after folder, separator and "ISN_Notify_" (11 chars). With
                 ' a 10-char folder the date begins at index 22.
-                FILE_NAME_LEN = Me.NotifyLogFolder.Length + NOTIFY_TOP_NAME.Length + 1
+                FILE_NAME_LEN = strLogFile.Length - Path.GetFileName(strLogFile).Length + NOTIFY_TOP_NAME.Length
                 START_DATE_NO = FILE_NAME_LEN
 
                 ' The 12 is 8 date digits plus ".log". Other files matching the wider search
