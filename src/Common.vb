@@ -827,7 +827,7 @@ Public Class Common
 						ar(i) = stReplace
 						Exit For
 					Else
-						ar.Remove(ar(i))
+						ar.RemoveAt(i)
 					End If
 				Next
 				' Rebuilds the text with CRLF between lines and none before the first.
@@ -844,6 +844,7 @@ Public Class Common
 				Next
 
 			End If
+			Return True
 		Catch ex As Exception
 			Dim msg As String = GetLogMessage("9999")
 			JobLog.GetInstance.WriteErrorLog("", "9999", msg, "(replaceString)" + ex.Message)

@@ -3,8 +3,8 @@ Option Explicit On
 
 
 ''' <summary>
-''' Starts the program configured for a folder, passing it the arriving file. Fields keep their
-''' values between calls on the same instance.
+''' Starts the program configured for a folder, passing it the arriving file. Each call builds its
+''' arguments anew; the error info keeps its value between calls on the same instance.
 ''' </summary>
 Public Class ExecProgram
 
@@ -67,7 +67,7 @@ Public Class ExecProgram
     ''' </summary>
     Public Function Execute(ByVal fInfo As FolderInfo, ByVal filePath As String) As Integer
 
-        Dim proc As System.Diagnostics.Process
+        Dim proc As System.Diagnostics.Process = Nothing
         Dim strCutFileName As String()
         Dim strExecWait As String
         Dim i_cont As Integer
@@ -100,6 +100,7 @@ Public Class ExecProgram
             Me.execInfo = Me.execInfo.Trim(""""c)
             strCutFileName = Split(Me.execInfo, """")
             Me.execPath = strCutFileName(0).ToString()
+            Me.strCon = ""
 
             For i_cont = 1 To strCutFileName.Length - 1
                 If strCutFileName(i_cont).Length = 0 Then
@@ -128,7 +129,7 @@ Public Class ExecProgram
 
             strExecWait = Nothing
             ' FolderExecWait is compared case-insensitively. A Nothing value throws here and
-            ' returns -9 after the program has already started.
+            ' returns -9 after the program has already started; Catch releases its handle.
             strExecWait = LCase(fInfo.FolderExecWait.ToString())
 
             If strExecWait.Equals("true") Then
@@ -158,6 +159,7 @@ Public Class ExecProgram
             Return 0
         Catch excpt As Exception
             Me.ExecErrorInfo = "ExecProgram" + excpt.Message
+            If proc IsNot Nothing Then proc.Dispose()
             Return -9
         End Try
 

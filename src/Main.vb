@@ -1032,10 +1032,11 @@ Public Class Main
         ''フォルダ監視停止
         TimerFolderPolling.Enabled = False ''TimerFolderPollingをEnableプロパティをFalseにします
         ' Flag 1 also ends a scan already running at its next folder. Clearing flgBalloonView
-        ' drops the pending summary, so the next scan starts empty.
+        ' drops the pending summary, so the next scan starts empty, and its blinking stops.
         flgStopObserve = 1 ''監視フラグフラグ変更
 
         MainIcon.Icon = My.Resources.Resources.MFP_Icon2
+        IconTimer.Enabled = False
         flgBalloonView = False
         MainIcon.Visible = True
 

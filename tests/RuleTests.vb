@@ -21,6 +21,14 @@ Public Class RuleTests
         Assert.Equal(-4, run("""" & sleeper & """", stored, "1"))
         Assert.Equal(-2, run("""" & Path.Combine(dir, "missing.sh") & """ ""%s""", stored, "10"))
         Assert.Equal(-1, run("""" & writer & """ ""%s""", Path.Combine(dir, "gone.pdf"), "10"))
+
+        ' One instance run for a second file passes that file alone.
+        Dim second = Path.Combine(dir, "second.pdf")
+        File.WriteAllText(second, "stored")
+        Dim exec As New ExecProgram(), folder As New FolderInfo With {.FolderExecProgram = """" & writer & """ ""%s""", .FolderExecWait = "True", .FolderExecTimeout = "10"}
+        Assert.Equal(0, exec.Execute(folder, stored))
+        Assert.Equal(0, exec.Execute(folder, second))
+        Assert.Equal(second, File.ReadAllText(output).TrimEnd())
     End Sub
 
     <Fact>
@@ -47,8 +55,12 @@ Public Class RuleTests
         Next
         Assert.Equal(0, JobLog.GetInstance().CreateLog(dir, "7", "0"))
         Assert.Equal(0, NotifyLog.GetInstance().CreateLog(dir, "7"))
-        Dim names = Directory.GetFiles(dir).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f, StringComparer.Ordinal)
-        Assert.Equal({"ISN_" & kept & ".log", "ISN_" & Today() & ".log", "ISN_Notify_" & kept & ".log", "ISN_Notify_" & Today() & ".log"}, names)
+        Dim names = Function() Directory.GetFiles(dir).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f, StringComparer.Ordinal)
+        Assert.Equal({"ISN_" & kept & ".log", "ISN_" & Today() & ".log", "ISN_Notify_" & kept & ".log", "ISN_Notify_" & Today() & ".log"}, names())
+        ' A folder given with a trailing separator prunes the same way.
+        Assert.Equal(0, JobLog.GetInstance().CreateLog(dir & Path.DirectorySeparatorChar, "6", "0"))
+        Assert.Equal(0, NotifyLog.GetInstance().CreateLog(dir & Path.DirectorySeparatorChar, "6"))
+        Assert.Equal({"ISN_" & Today() & ".log", "ISN_Notify_" & Today() & ".log"}, names())
 
         Dim trace = Path.Combine(dir, "ISN_" & Today() & ".log")
         JobLog.GetInstance().WriteTraceLog("", "", "level 0 trace", "(test)")
@@ -92,14 +104,14 @@ Public Class RuleTests
     Public Sub LongBalloonTextIsCutWithTheMarkerOnItsLastLine()
         Dim lines = Enumerable.Range(1, 12).Select(Function(i) i.ToString("00") & New String("x"c, 28))
         Dim text = String.Join(Environment.NewLine, lines)
-        Common.replaceString(text, 250, "・・・")
+        Assert.True(Common.replaceString(text, 250, "・・・"))
         Assert.True(text.Length <= 250, text)
         Assert.StartsWith(lines(0) & Environment.NewLine, text)
         Assert.EndsWith(Environment.NewLine & "・・・", text)
 
         Dim shortText = "経理部の受信" & Environment.NewLine & "件数：1件"
         Dim unchanged = shortText
-        Common.replaceString(unchanged, 250, "・・・")
+        Assert.True(Common.replaceString(unchanged, 250, "・・・"))
         Assert.Equal(shortText, unchanged)
     End Sub
 
