@@ -844,7 +844,7 @@ Public Class SetupFile
             End If
 
             ' This runs before ChkInputValueObserFolder so that no folder field is Nothing when
-            ' ToString and Trim are called on it there.
+            ' Trim is called on it there.
             If Not ChkObserFolderKeyEmpty() Then
                 Return False
             End If
@@ -922,7 +922,7 @@ Public Class SetupFile
                 LogLevel = Constant.DEFAULT_OUTPUT_LOG_LEVEL
                 logMessage = Common.GetLogMessage("1002", LOG_LEVEL, _
                                                               "キーなし", Constant.DEFAULT_OUTPUT_LOG_LEVEL)
-                JobLog.GetInstance().WriteErrorLog("", CStr(1002), logMessage, "")
+                JobLog.GetInstance().WriteErrorLog("", "1002", logMessage, "")
             End If
 
             'LogSaveDayに値がセットされていない場合、初期値セット
@@ -933,14 +933,14 @@ Public Class SetupFile
                 LogSaveDay = Constant.DEFAULT_OUTPUT_LOG_SAVE
                 logMessage = Common.GetLogMessage("1002", LOG_SAVE_DAY, _
                                                               "キーなし", Constant.DEFAULT_OUTPUT_LOG_SAVE)
-                JobLog.GetInstance().WriteErrorLog("", CStr(1002), logMessage, "")
+                JobLog.GetInstance().WriteErrorLog("", "1002", logMessage, "")
             End If
 
             'LogSaveDay数値チェック
             If Not Common.ChkformatNumerical(LogSaveDay, 1, 99) Then
                 logMessage = Common.GetLogMessage("1002", LOG_SAVE_DAY, _
                                                               LogSaveDay, Constant.DEFAULT_OUTPUT_LOG_SAVE)
-                JobLog.GetInstance().WriteErrorLog("", CStr(1002), logMessage, "")
+                JobLog.GetInstance().WriteErrorLog("", "1002", logMessage, "")
                 LogSaveDay = Constant.DEFAULT_OUTPUT_LOG_SAVE
             End If
 
@@ -949,7 +949,7 @@ Public Class SetupFile
             If Not Common.ChkformatNumerical(LogLevel, 0, 1) Then
                 logMessage = Common.GetLogMessage("1002", LOG_LEVEL, _
                                                               LogLevel, Constant.DEFAULT_OUTPUT_LOG_LEVEL)
-                JobLog.GetInstance().WriteErrorLog("", CStr(1002), logMessage, "")
+                JobLog.GetInstance().WriteErrorLog("", "1002", logMessage, "")
                 LogLevel = Constant.DEFAULT_OUTPUT_LOG_LEVEL
             End If
 
@@ -981,7 +981,7 @@ Public Class SetupFile
                 MaxFolderCount = Constant.DEFAULT_MAX_FOLDER_COUNT
                 logMessage = Common.GetLogMessage("1002", MAX_FOLDER_COUNT, _
                                                                "キーなし", Constant.DEFAULT_MAX_FOLDER_COUNT)
-                JobLog.GetInstance().WriteErrorLog("", CStr(1002), logMessage, "")
+                JobLog.GetInstance().WriteErrorLog("", "1002", logMessage, "")
             End If
 
             'DEFAULT_MESSAGEの値がキーなし場合
@@ -992,7 +992,7 @@ Public Class SetupFile
                 valueDefaultMessage = Constant.DEFAULT_MESSAGE
                 logMessage = Common.GetLogMessage("1002", DEFAULT_MESSAGE, _
                                                                "キーなし", Constant.DEFAULT_MESSAGE)
-                JobLog.GetInstance().WriteErrorLog("", CStr(1002), logMessage, "")
+                JobLog.GetInstance().WriteErrorLog("", "1002", logMessage, "")
             End If
 
             'FILE_TYPEの値がキーなし場合
@@ -1003,7 +1003,7 @@ Public Class SetupFile
                 valuePollingFileType = Constant.DEFAULT_FILE_TYPE
                 logMessage = Common.GetLogMessage("1002", FILE_TYPE, _
                                                                "キーなし", Constant.DEFAULT_FILE_TYPE)
-                JobLog.GetInstance().WriteErrorLog("", CStr(1002), logMessage, "")
+                JobLog.GetInstance().WriteErrorLog("", "1002", logMessage, "")
             End If
 
             'FileIntervalの値がキーなしパターン
@@ -1014,7 +1014,7 @@ Public Class SetupFile
                 valueFileInterval = Constant.DEFAULT_FILE_SIZE_INTERVAL
                 logMessage = Common.GetLogMessage("1002", FILE_INTERVAL, _
                                                    "キーなし", Constant.DEFAULT_FILE_SIZE_INTERVAL)
-                JobLog.GetInstance().WriteErrorLog("", CStr(1002), logMessage, "")
+                JobLog.GetInstance().WriteErrorLog("", "1002", logMessage, "")
             End If
 
             'FileRetryの値がキーなしパターン
@@ -1025,7 +1025,7 @@ Public Class SetupFile
                 valueFileRetry = Constant.DEFAULT_FILE_SIZE_RETRY
                 logMessage = Common.GetLogMessage("1002", FILE_RETRY, _
                                                    "キーなし", Constant.DEFAULT_FILE_SIZE_RETRY)
-                JobLog.GetInstance().WriteErrorLog("", CStr(1002), logMessage, "")
+                JobLog.GetInstance().WriteErrorLog("", "1002", logMessage, "")
             End If
 
             '通常ポーリング間隔
@@ -1036,7 +1036,7 @@ Public Class SetupFile
                 FolderInterval = Constant.DEFAULT_FOLDER_INTERVAL
                 logMessage = Common.GetLogMessage("1002", FOLDER_INTERVAL, _
                                                    "キーなし", Constant.DEFAULT_FOLDER_INTERVAL)
-                JobLog.GetInstance().WriteErrorLog("", CStr(1002), logMessage, "")
+                JobLog.GetInstance().WriteErrorLog("", "1002", logMessage, "")
             End If
 
             'PollingFileTypeの値がキーなしパターン
@@ -1047,7 +1047,7 @@ Public Class SetupFile
                 PollingFileType = Constant.DEFAULT_FILE_TYPE
                 logMessage = Common.GetLogMessage("1002", FILE_TYPE, _
                                                    "キーなし", Constant.DEFAULT_FILE_TYPE)
-                JobLog.GetInstance().WriteErrorLog("", CStr(1002), logMessage, "")
+                JobLog.GetInstance().WriteErrorLog("", "1002", logMessage, "")
             End If
 
             'FolderExistTimeの値がキーなしパターン
@@ -1058,7 +1058,7 @@ Public Class SetupFile
                 valueFolderExistTime = Constant.DEFAULT_FOLDER_EXIST_TIME
                 logMessage = Common.GetLogMessage("1002", FOLDER_EXIST_TIME, _
                                                    "キーなし", Constant.DEFAULT_FOLDER_EXIST_TIME)
-                JobLog.GetInstance().WriteErrorLog("", CStr(1002), logMessage, "")
+                JobLog.GetInstance().WriteErrorLog("", "1002", logMessage, "")
             End If
 
             'PopupNotifyの値がキーなしパターン
@@ -1069,7 +1069,7 @@ Public Class SetupFile
                 valuePopupNotify = Constant.DEFAULT_POPUP_NOTIFY
                 logMessage = Common.GetLogMessage("1002", POPUP_NOTIFY, _
                                                    "キーなし", Constant.DEFAULT_POPUP_NOTIFY)
-                JobLog.GetInstance().WriteErrorLog("", CStr(1002), logMessage, "")
+                JobLog.GetInstance().WriteErrorLog("", "1002", logMessage, "")
             End If
 
         Catch ex As Exception
@@ -1096,7 +1096,7 @@ Public Class SetupFile
                 SendSound = Constant.DEFAULT_SEND_SOUND
                 logMessage = Common.GetLogMessage("1002", SEND_SOUND, _
                                                    "キーなし", Constant.DEFAULT_SEND_SOUND)
-                JobLog.GetInstance().WriteErrorLog("", CStr(1002), logMessage, "")
+                JobLog.GetInstance().WriteErrorLog("", "1002", logMessage, "")
             End If
 
             'SendSoundTypeの値がキーなしパターン
@@ -1107,7 +1107,7 @@ Public Class SetupFile
                 SendSoundType = Constant.DEFAULT_SEND_SOUND_TYPE
                 logMessage = Common.GetLogMessage("1002", SEND_SOUND_TYPE, _
                                                    "キーなし", Constant.DEFAULT_SEND_SOUND_TYPE)
-                JobLog.GetInstance().WriteErrorLog("", CStr(1002), logMessage, "")
+                JobLog.GetInstance().WriteErrorLog("", "1002", logMessage, "")
             End If
 
             'SendSoundFileの値がキーなしパターン
@@ -1118,7 +1118,7 @@ Public Class SetupFile
                 SendSoundFile = Constant.DEFAULT_SEND_SOUND_FILE
                 logMessage = Common.GetLogMessage("1002", SEND_SOUND_FILE, _
                                                    "キーなし")
-                JobLog.GetInstance().WriteErrorLog("", CStr(1002), logMessage, "")
+                JobLog.GetInstance().WriteErrorLog("", "1002", logMessage, "")
             End If
 
             'ErrorSoundの値がキーなしパターン
@@ -1129,7 +1129,7 @@ Public Class SetupFile
                 ErrorSound = Constant.DEFAULT_ERROR_SOUND
                 logMessage = Common.GetLogMessage("1002", ERROR_SOUND, _
                                                                "キーなし", Constant.DEFAULT_ERROR_SOUND)
-                JobLog.GetInstance().WriteErrorLog("", CStr(1002), logMessage, "")
+                JobLog.GetInstance().WriteErrorLog("", "1002", logMessage, "")
             End If
 
             'ErrorSoundTypeの値がキーなしパターン
@@ -1140,7 +1140,7 @@ Public Class SetupFile
                 ErrorSoundType = Constant.DEFAULT_ERROR_SOUND_TYPE
                 logMessage = Common.GetLogMessage("1002", ERROR_SOUND_TYPE, _
                                                                "キーなし", Constant.DEFAULT_ERROR_SOUND_TYPE)
-                JobLog.GetInstance().WriteErrorLog("", CStr(1002), logMessage, "")
+                JobLog.GetInstance().WriteErrorLog("", "1002", logMessage, "")
             End If
 
             'ErrorSoundFileの値がキーなしパターン
@@ -1151,7 +1151,7 @@ Public Class SetupFile
                 ErrorSoundFile = Constant.DEFAULT_ERROR_SOUND_FILE
                 logMessage = Common.GetLogMessage("1002", ERROR_SOUND_FILE, _
                                                                "キーなし")
-                JobLog.GetInstance().WriteErrorLog("", CStr(1002), logMessage, "")
+                JobLog.GetInstance().WriteErrorLog("", "1002", logMessage, "")
             End If
 
         Catch ex As Exception
@@ -1191,7 +1191,7 @@ Public Class SetupFile
                     GetFolderInfo(i).FolderFromPath = Constant.DEFAULT_FOLDER_FROM_PATH
                     logMessage = Common.GetLogMessage("1002", SetupFile.FOLDER_FROM_PATH + CStr(i + 1), _
                                              "キーなし")
-                    JobLog.GetInstance().WriteErrorLog("", CStr(1002), logMessage, "")
+                    JobLog.GetInstance().WriteErrorLog("", "1002", logMessage, "")
                 End If
 
 
@@ -1203,7 +1203,7 @@ Public Class SetupFile
                     GetFolderInfo(i).FolderEnabled = Constant.DEFAULT_FOLDER_ENABLED
                     logMessage = Common.GetLogMessage("1002", SetupFile.FOLDER_ENABLED + CStr(i + 1), _
                                              "キーなし")
-                    JobLog.GetInstance().WriteErrorLog("", CStr(1002), logMessage, "")
+                    JobLog.GetInstance().WriteErrorLog("", "1002", logMessage, "")
                 End If
 
                 'FolderExecProgramの値がキーなしパターン
@@ -1214,7 +1214,7 @@ Public Class SetupFile
                     GetFolderInfo(i).FolderExecProgram = Constant.DEFAULT_FOLDER_EXECPROGRAM
                     logMessage = Common.GetLogMessage("1002", SetupFile.FOLDER_EXECPROGRAM + CStr(i + 1), _
                                              "キーなし")
-                    JobLog.GetInstance().WriteErrorLog("", CStr(1002), logMessage, "")
+                    JobLog.GetInstance().WriteErrorLog("", "1002", logMessage, "")
                 End If
 
                 'FolderNotifyの値がキーなしパターン
@@ -1225,7 +1225,7 @@ Public Class SetupFile
                     GetFolderInfo(i).FolderNotify = Constant.DEFAULT_FOLDER_NOTIFY
                     logMessage = Common.GetLogMessage("1002", SetupFile.FOLDER_NOTIFY + CStr(i + 1), _
                                              "キーなし")
-                    JobLog.GetInstance().WriteErrorLog("", CStr(1002), logMessage, "")
+                    JobLog.GetInstance().WriteErrorLog("", "1002", logMessage, "")
                 End If
 
                 'FolderMessageの値がキーなしパターン
@@ -1236,7 +1236,7 @@ Public Class SetupFile
                     GetFolderInfo(i).FolderMessage = Constant.DEFAULT_SPACE_MESSAGE
                     logMessage = Common.GetLogMessage("1002", SetupFile.FOLDER_MESSAGE + CStr(i + 1), _
                                              "キーなし")
-                    JobLog.GetInstance().WriteErrorLog("", CStr(1002), logMessage, "")
+                    JobLog.GetInstance().WriteErrorLog("", "1002", logMessage, "")
                 End If
 
                 'FolderExecWaitの値がキーなしパターン
@@ -1247,7 +1247,7 @@ Public Class SetupFile
                     GetFolderInfo(i).FolderExecWait = Constant.DEFAULT_FOLDER_EXECWAIT
                     logMessage = Common.GetLogMessage("1002", SetupFile.FOLDER_EXECWAIT + CStr(i + 1), _
                                              "キーなし")
-                    JobLog.GetInstance().WriteErrorLog("", CStr(1002), logMessage, "")
+                    JobLog.GetInstance().WriteErrorLog("", "1002", logMessage, "")
                 End If
 
                 'FolderExecTimeoutの値がキーなしパターン
@@ -1258,7 +1258,7 @@ Public Class SetupFile
                     GetFolderInfo(i).FolderExecTimeout = Constant.DEFAULT_FOLDER_EXECTIMEOUT
                     logMessage = Common.GetLogMessage("1002", SetupFile.FOLDER_EXECTIMEOUT + CStr(i + 1), _
                                              "キーなし")
-                    JobLog.GetInstance().WriteErrorLog("", CStr(1002), logMessage, "")
+                    JobLog.GetInstance().WriteErrorLog("", "1002", logMessage, "")
                 End If
             Next
 
@@ -1294,7 +1294,7 @@ Public Class SetupFile
             (Not Common.ChkformatNumerical(MaxFolderCount, 1, 99)) Then
                 logMessage = Common.GetLogMessage("1002", MAX_FOLDER_COUNT, _
                                                            MaxFolderCount, Constant.DEFAULT_MAX_FOLDER_COUNT)
-                JobLog.GetInstance().WriteErrorLog("", CStr(1002), logMessage, "")
+                JobLog.GetInstance().WriteErrorLog("", "1002", logMessage, "")
                 MaxFolderCount = Constant.DEFAULT_MAX_FOLDER_COUNT
             End If
 
@@ -1302,7 +1302,7 @@ Public Class SetupFile
             If Not Common.ChkEmptyValue(DefaultMessage) Then
                 logMessage = Common.GetLogMessage("1002", DEFAULT_MESSAGE, _
                                                            DefaultMessage, Constant.DEFAULT_MESSAGE)
-                JobLog.GetInstance().WriteErrorLog("", CStr(1002), logMessage, "")
+                JobLog.GetInstance().WriteErrorLog("", "1002", logMessage, "")
                 DefaultMessage = Constant.DEFAULT_MESSAGE
             End If
 
@@ -1310,7 +1310,7 @@ Public Class SetupFile
             If Not Common.ChkEmptyValue(PollingFileType) Then
                 logMessage = Common.GetLogMessage("1002", FILE_TYPE, _
               PollingFileType, Constant.DEFAULT_FILE_TYPE)
-                JobLog.GetInstance().WriteErrorLog("", CStr(1002), logMessage, "")
+                JobLog.GetInstance().WriteErrorLog("", "1002", logMessage, "")
                 PollingFileType = Constant.DEFAULT_FILE_TYPE
             End If
 
@@ -1318,7 +1318,7 @@ Public Class SetupFile
             If Not Common.ChkFileformatValue(PollingFileType) Then
                 logMessage = Common.GetLogMessage("1002", FILE_TYPE, _
               PollingFileType, Constant.DEFAULT_FILE_TYPE)
-                JobLog.GetInstance().WriteErrorLog("", CStr(1002), logMessage, "")
+                JobLog.GetInstance().WriteErrorLog("", "1002", logMessage, "")
                 PollingFileType = Constant.DEFAULT_FILE_TYPE
             End If
 
@@ -1326,7 +1326,7 @@ Public Class SetupFile
             If Not Common.ChkformatNumerical(FolderInterval, 10, 300) Then
                 logMessage = Common.GetLogMessage("1002", FOLDER_INTERVAL, _
                                                            FolderInterval, Constant.DEFAULT_FOLDER_INTERVAL)
-                JobLog.GetInstance().WriteErrorLog("", CStr(1002), logMessage, "")
+                JobLog.GetInstance().WriteErrorLog("", "1002", logMessage, "")
                 FolderInterval = Constant.DEFAULT_FOLDER_INTERVAL
             End If
 
@@ -1335,7 +1335,7 @@ Public Class SetupFile
             If Not Common.ChkformatNumerical(FileInterval, 1, 15) Then
                 logMessage = Common.GetLogMessage("1002", FILE_INTERVAL, _
                                                            FileInterval, Constant.DEFAULT_FILE_SIZE_INTERVAL)
-                JobLog.GetInstance().WriteErrorLog("", CStr(1002), logMessage, "")
+                JobLog.GetInstance().WriteErrorLog("", "1002", logMessage, "")
                 FileInterval = Constant.DEFAULT_FILE_SIZE_INTERVAL
             End If
 
@@ -1343,7 +1343,7 @@ Public Class SetupFile
             If Not Common.ChkformatNumerical(FileRetry, 1, 60) Then
                 logMessage = Common.GetLogMessage("1002", FILE_RETRY, _
                                                            FileRetry, Constant.DEFAULT_FILE_SIZE_RETRY)
-                JobLog.GetInstance().WriteErrorLog("", CStr(1002), logMessage, "")
+                JobLog.GetInstance().WriteErrorLog("", "1002", logMessage, "")
                 FileRetry = Constant.DEFAULT_FILE_SIZE_RETRY
             End If
 
@@ -1351,7 +1351,7 @@ Public Class SetupFile
             If Not Common.ChkformatNumerical(FolderExistTime, 5, 60) Then
                 logMessage = Common.GetLogMessage("1002", FOLDER_EXIST_TIME, _
                                                            FolderExistTime, Constant.DEFAULT_FOLDER_EXIST_TIME)
-                JobLog.GetInstance().WriteErrorLog("", CStr(1002), logMessage, "")
+                JobLog.GetInstance().WriteErrorLog("", "1002", logMessage, "")
                 FolderExistTime = Constant.DEFAULT_FOLDER_EXIST_TIME
             End If
 
@@ -1359,7 +1359,7 @@ Public Class SetupFile
             If Not Common.ChkformatValue(PopupNotify) Then
                 logMessage = Common.GetLogMessage("1002", POPUP_NOTIFY, _
                                                            PopupNotify, Constant.DEFAULT_POPUP_NOTIFY)
-                JobLog.GetInstance().WriteErrorLog("", CStr(1002), logMessage, "")
+                JobLog.GetInstance().WriteErrorLog("", "1002", logMessage, "")
                 PopupNotify = Constant.DEFAULT_POPUP_NOTIFY
             End If
 
@@ -1387,13 +1387,13 @@ Public Class SetupFile
             If Not Common.ChkEmptyValue(SendSound) Then
                 logMessage = Common.GetLogMessage("1002", SEND_SOUND, _
                                                            SendSound, Constant.DEFAULT_SEND_SOUND)
-                JobLog.GetInstance().WriteErrorLog("", CStr(1002), logMessage, "")
+                JobLog.GetInstance().WriteErrorLog("", "1002", logMessage, "")
                 SendSound = Constant.DEFAULT_SEND_SOUND
             End If
             If Not Common.ChkformatValue(SendSound) Then
                 logMessage = Common.GetLogMessage("1002", SEND_SOUND, _
                                                            SendSound, Constant.DEFAULT_SEND_SOUND)
-                JobLog.GetInstance().WriteErrorLog("", CStr(1002), logMessage, "")
+                JobLog.GetInstance().WriteErrorLog("", "1002", logMessage, "")
                 SendSound = Constant.DEFAULT_SEND_SOUND
             End If
 
@@ -1401,14 +1401,14 @@ Public Class SetupFile
             If Not Common.ChkEmptyValue(SendSoundType) Then
                 logMessage = Common.GetLogMessage("1002", SEND_SOUND_TYPE, _
                                                            SendSoundType, Constant.DEFAULT_SEND_SOUND_TYPE)
-                JobLog.GetInstance().WriteErrorLog("", CStr(1002), logMessage, "")
+                JobLog.GetInstance().WriteErrorLog("", "1002", logMessage, "")
                 SendSoundType = Constant.DEFAULT_SEND_SOUND_TYPE
             End If
 
             If Not Common.ChkformatNumerical(SendSoundType, 0, 1) Then
                 logMessage = Common.GetLogMessage("1002", SEND_SOUND_TYPE, _
                                                            SendSoundType, Constant.DEFAULT_SEND_SOUND_TYPE)
-                JobLog.GetInstance().WriteErrorLog("", CStr(1002), logMessage, "")
+                JobLog.GetInstance().WriteErrorLog("", "1002", logMessage, "")
                 SendSoundType = Constant.DEFAULT_SEND_SOUND_TYPE
             End If
 
@@ -1417,20 +1417,20 @@ Public Class SetupFile
                 If Not Common.ChkEmptyValue(SendSoundFile) Or Not System.IO.File.Exists(SendSoundFile) Then
                     logMessage = Common.GetLogMessage("1003", SEND_SOUND_FILE, _
                                                                 SendSoundFile)
-                    JobLog.GetInstance().WriteErrorLog("", CStr(1003), logMessage, "")
+                    JobLog.GetInstance().WriteErrorLog("", "1003", logMessage, "")
                     SendSoundFile = Constant.DEFAULT_SEND_SOUND_FILE
                 End If
             End If
             If Not Common.ChkEmptyValue(ErrorSound) Then
                 logMessage = Common.GetLogMessage("1002", ERROR_SOUND, _
                                                            ErrorSound, Constant.DEFAULT_ERROR_SOUND)
-                JobLog.GetInstance().WriteErrorLog("", CStr(1002), logMessage, "")
+                JobLog.GetInstance().WriteErrorLog("", "1002", logMessage, "")
                 ErrorSound = Constant.DEFAULT_ERROR_SOUND
             End If
             If Not Common.ChkformatValue(ErrorSound) Then
                 logMessage = Common.GetLogMessage("1002", ERROR_SOUND, _
                                                            ErrorSound, Constant.DEFAULT_ERROR_SOUND)
-                JobLog.GetInstance().WriteErrorLog("", CStr(1002), logMessage, "")
+                JobLog.GetInstance().WriteErrorLog("", "1002", logMessage, "")
                 ErrorSound = Constant.DEFAULT_ERROR_SOUND
             End If
 
@@ -1438,14 +1438,14 @@ Public Class SetupFile
             If Not Common.ChkEmptyValue(ErrorSoundType) Then
                 logMessage = Common.GetLogMessage("1002", ERROR_SOUND_TYPE, _
                                                            ErrorSoundType, Constant.DEFAULT_ERROR_SOUND_TYPE)
-                JobLog.GetInstance().WriteErrorLog("", CStr(1002), logMessage, "")
+                JobLog.GetInstance().WriteErrorLog("", "1002", logMessage, "")
                 ErrorSoundType = Constant.DEFAULT_ERROR_SOUND_TYPE
             End If
 
             If Not Common.ChkformatNumerical(ErrorSoundType, 0, 1) Then
                 logMessage = Common.GetLogMessage("1002", ERROR_SOUND_TYPE, _
                                                            ErrorSoundType, Constant.DEFAULT_ERROR_SOUND_TYPE)
-                JobLog.GetInstance().WriteErrorLog("", CStr(1002), logMessage, "")
+                JobLog.GetInstance().WriteErrorLog("", "1002", logMessage, "")
                 ErrorSoundType = Constant.DEFAULT_ERROR_SOUND_TYPE
             End If
 
@@ -1453,7 +1453,7 @@ Public Class SetupFile
                 If Not Common.ChkEmptyValue(ErrorSoundFile) Or Not System.IO.File.Exists(ErrorSoundFile) Then
                     logMessage = Common.GetLogMessage("1003", ERROR_SOUND_FILE, _
                                           ErrorSoundFile)
-                    JobLog.GetInstance().WriteErrorLog("", CStr(1003), logMessage, "")
+                    JobLog.GetInstance().WriteErrorLog("", "1003", logMessage, "")
                     ErrorSoundFile = Constant.DEFAULT_ERROR_SOUND_FILE
                 End If
 
@@ -1496,9 +1496,9 @@ Public Class SetupFile
                     '第一番目フォルダの設定処理
                     '--------------------
                     '閲覧するフォルダの値にNULLや空があるかのチェック
-                    If (Not Common.ChkEmptyValue(fInfo.FolderFromPath.ToString())) Then
+                    If (Not Common.ChkEmptyValue(fInfo.FolderFromPath)) Then
                         logMessage = Common.GetLogMessage("1008", FOLDER_FROM_PATH + CStr(index + 1))
-                        JobLog.GetInstance().WriteErrorLog("", CStr(1008), logMessage, "フォルダ名が空です")
+                        JobLog.GetInstance().WriteErrorLog("", "1008", logMessage, "フォルダ名が空です")
                         ' Setting isSetupOK to True marks a failure, and the function returns
                         ' False after the loop.
                         isSetupOK = True
@@ -1507,27 +1507,27 @@ Public Class SetupFile
                     End If
 
                     'フォルダ存在確認時間
-                    Dim errorFolderExistTime As Object = Integer.Parse(FolderExistTime) * 1000
+                    Dim errorFolderExistTime As Integer = Integer.Parse(FolderExistTime) * 1000
 
                     '閲覧するフォルダの値が存在するか判断してください
-                    If System.IO.Directory.Exists(fInfo.FolderFromPath.ToString()) = False Then
+                    If System.IO.Directory.Exists(fInfo.FolderFromPath) = False Then
                         System.Threading.Thread.Sleep(errorFolderExistTime)
 
-                        If System.IO.Directory.Exists(fInfo.FolderFromPath.ToString()) = False Then
+                        If System.IO.Directory.Exists(fInfo.FolderFromPath) = False Then
                             logMessage = Common.GetLogMessage("1008", FOLDER_FROM_PATH + CStr(index + 1))
-                            JobLog.GetInstance().WriteErrorLog("", CStr(1008), logMessage, "指定されたフォルダが見つかりません")
+                            JobLog.GetInstance().WriteErrorLog("", "1008", logMessage, "指定されたフォルダが見つかりません")
 
                             isSetupOK = True
-                            errorFolderPath = fInfo.FolderFromPath.ToString()
+                            errorFolderPath = fInfo.FolderFromPath
                             Exit For
                         End If
 
                     End If
 
-                    If (Not Common.ChkEmptyValue(fInfo.FolderEnabled.ToString()) Or _
+                    If (Not Common.ChkEmptyValue(fInfo.FolderEnabled) Or _
                     Not Common.ChkformatValue(fInfo.FolderEnabled)) Then
                         logMessage = Common.GetLogMessage("1008", FOLDER_ENABLED + CStr(index + 1))
-                        JobLog.GetInstance().WriteErrorLog("", CStr(1008), logMessage, "")
+                        JobLog.GetInstance().WriteErrorLog("", "1008", logMessage, "")
                         isSetupOK = True
 
                         Exit For
@@ -1541,13 +1541,13 @@ Public Class SetupFile
                     programPath = fInfo.FolderExecProgram.Trim()
                     programPath = programPath.Trim(""""c)
                     Dim strArr() As String = Split(programPath, """")
-                    programPath = strArr(0).ToString()
+                    programPath = strArr(0)
 
                     'プログラムの実在性の確認
                     If (Common.ChkEmptyValue(programPath)) And _
                     Not System.IO.File.Exists(programPath) Then
                         logMessage = Common.GetLogMessage("1008", FOLDER_EXECPROGRAM + CStr(index + 1))
-                        JobLog.GetInstance().WriteErrorLog("", CStr(1008), logMessage, "")
+                        JobLog.GetInstance().WriteErrorLog("", "1008", logMessage, "")
                         isSetupOK = True
 
                         Exit For
@@ -1555,32 +1555,32 @@ Public Class SetupFile
 
                     ' ExecWait, ExecTimeout and Notify are checked only when a program is
                     ' configured. The timeout must be 0..3600 seconds.
-                    If (Common.ChkEmptyValue(fInfo.FolderExecProgram.ToString())) AndAlso _
-                    (Not Common.ChkEmptyValue(fInfo.FolderExecWait.ToString()) Or _
-                    Not Common.ChkformatValue(fInfo.FolderExecWait.ToString())) Then
+                    If (Common.ChkEmptyValue(fInfo.FolderExecProgram)) AndAlso _
+                    (Not Common.ChkEmptyValue(fInfo.FolderExecWait) Or _
+                    Not Common.ChkformatValue(fInfo.FolderExecWait)) Then
                         logMessage = Common.GetLogMessage("1008", FOLDER_EXECWAIT + CStr(index + 1))
-                        JobLog.GetInstance().WriteErrorLog("", CStr(1008), logMessage, "")
+                        JobLog.GetInstance().WriteErrorLog("", "1008", logMessage, "")
                         isSetupOK = True
 
                         Exit For
                     End If
 
-                    If (Common.ChkEmptyValue(fInfo.FolderExecProgram.ToString())) AndAlso _
-                    ((Not Common.ChkEmptyValue(fInfo.FolderExecTimeout.ToString()) Or _
-                    Not Common.ChkformatNumerical(fInfo.FolderExecTimeout.ToString(), 0, 3600))) Then
+                    If (Common.ChkEmptyValue(fInfo.FolderExecProgram)) AndAlso _
+                    ((Not Common.ChkEmptyValue(fInfo.FolderExecTimeout) Or _
+                    Not Common.ChkformatNumerical(fInfo.FolderExecTimeout, 0, 3600))) Then
                         logMessage = Common.GetLogMessage("1008", FOLDER_EXECTIMEOUT + CStr(index + 1))
-                        JobLog.GetInstance().WriteErrorLog("", CStr(1008), logMessage, "")
+                        JobLog.GetInstance().WriteErrorLog("", "1008", logMessage, "")
                         isSetupOK = True
 
                         Exit For
                     End If
 
-                    If Common.ChkEmptyValue(fInfo.FolderExecProgram.ToString()) Then
+                    If Common.ChkEmptyValue(fInfo.FolderExecProgram) Then
 
-                        If (Not Common.ChkEmptyValue(fInfo.FolderNotify.ToString()) Or _
-                        Not Common.ChkformatValue(fInfo.FolderNotify.ToString())) Then
+                        If (Not Common.ChkEmptyValue(fInfo.FolderNotify) Or _
+                        Not Common.ChkformatValue(fInfo.FolderNotify)) Then
                             logMessage = Common.GetLogMessage("1008", FOLDER_NOTIFY + CStr(index + 1))
-                            JobLog.GetInstance().WriteErrorLog("", CStr(1008), logMessage, "")
+                            JobLog.GetInstance().WriteErrorLog("", "1008", logMessage, "")
                             isSetupOK = True
 
                             Exit For
@@ -1593,19 +1593,19 @@ Public Class SetupFile
                     '第二番目以降フォルダの設定処理
                     '--------------------
                     'フォルダ存在確認時間
-                    Dim errorFolderExistTime As Object = Integer.Parse(FolderExistTime) * 1000
+                    Dim errorFolderExistTime As Integer = Integer.Parse(FolderExistTime) * 1000
 
                     ' Unlike folder 1, later folders accept an empty path.
-                    If (Common.ChkEmptyValue(fInfo.FolderFromPath.ToString())) Then
-                        If System.IO.Directory.Exists(fInfo.FolderFromPath.ToString()) = False Then
+                    If (Common.ChkEmptyValue(fInfo.FolderFromPath)) Then
+                        If System.IO.Directory.Exists(fInfo.FolderFromPath) = False Then
                             System.Threading.Thread.Sleep(errorFolderExistTime)
 
-                            If System.IO.Directory.Exists(fInfo.FolderFromPath.ToString()) = False Then
+                            If System.IO.Directory.Exists(fInfo.FolderFromPath) = False Then
                                 logMessage = Common.GetLogMessage("1008", FOLDER_FROM_PATH + CStr(index + 1))
-                                JobLog.GetInstance().WriteErrorLog("", CStr(1008), logMessage, "指定されたフォルダが見つかりません")
+                                JobLog.GetInstance().WriteErrorLog("", "1008", logMessage, "指定されたフォルダが見つかりません")
 
                                 isSetupOK = True
-                                errorFolderPath = fInfo.FolderFromPath.ToString()
+                                errorFolderPath = fInfo.FolderFromPath
                                 Exit For
                             End If
 
@@ -1614,12 +1614,12 @@ Public Class SetupFile
 
                     ' Directory.Exists is also False for an empty path, so an unused slot skips
                     ' all remaining checks.
-                    If System.IO.Directory.Exists(fInfo.FolderFromPath.ToString()) Then
+                    If System.IO.Directory.Exists(fInfo.FolderFromPath) Then
 
-                        If (Not Common.ChkEmptyValue(fInfo.FolderEnabled.ToString()) Or _
-                        Not Common.ChkformatValue(fInfo.FolderEnabled.ToString())) Then
+                        If (Not Common.ChkEmptyValue(fInfo.FolderEnabled) Or _
+                        Not Common.ChkformatValue(fInfo.FolderEnabled)) Then
                             logMessage = Common.GetLogMessage("1008", FOLDER_ENABLED + CStr(index + 1))
-                            JobLog.GetInstance().WriteErrorLog("", CStr(1008), logMessage, "")
+                            JobLog.GetInstance().WriteErrorLog("", "1008", logMessage, "")
                             isSetupOK = True
 
                             Exit For
@@ -1628,44 +1628,44 @@ Public Class SetupFile
                         programPath = fInfo.FolderExecProgram.Trim()
                         programPath = programPath.Trim(""""c)
                         Dim strArr() As String = Split(programPath, """")
-                        programPath = strArr(0).ToString()
+                        programPath = strArr(0)
 
                         'プログラムの実在性の確認
                         If (Common.ChkEmptyValue(programPath)) And _
                         Not System.IO.File.Exists(programPath) Then
                             logMessage = Common.GetLogMessage("1008", FOLDER_EXECPROGRAM + CStr(index + 1))
-                            JobLog.GetInstance().WriteErrorLog("", CStr(1008), logMessage, "")
+                            JobLog.GetInstance().WriteErrorLog("", "1008", logMessage, "")
                             isSetupOK = True
 
                             Exit For
                         End If
 
-                        If (Common.ChkEmptyValue(fInfo.FolderExecProgram.ToString())) AndAlso _
-                        (Not Common.ChkEmptyValue(fInfo.FolderExecWait.ToString()) Or _
-                        Not Common.ChkformatValue(fInfo.FolderExecWait.ToString())) Then
+                        If (Common.ChkEmptyValue(fInfo.FolderExecProgram)) AndAlso _
+                        (Not Common.ChkEmptyValue(fInfo.FolderExecWait) Or _
+                        Not Common.ChkformatValue(fInfo.FolderExecWait)) Then
                             logMessage = Common.GetLogMessage("1008", FOLDER_EXECWAIT + CStr(index + 1))
-                            JobLog.GetInstance().WriteErrorLog("", CStr(1008), logMessage, "")
+                            JobLog.GetInstance().WriteErrorLog("", "1008", logMessage, "")
                             isSetupOK = True
 
                             Exit For
                         End If
 
-                        If (Common.ChkEmptyValue(fInfo.FolderExecProgram.ToString())) AndAlso _
-                        ((Not Common.ChkEmptyValue(fInfo.FolderExecTimeout.ToString()) Or _
-                        Not Common.ChkformatNumerical(fInfo.FolderExecTimeout.ToString(), 0, 3600))) Then
+                        If (Common.ChkEmptyValue(fInfo.FolderExecProgram)) AndAlso _
+                        ((Not Common.ChkEmptyValue(fInfo.FolderExecTimeout) Or _
+                        Not Common.ChkformatNumerical(fInfo.FolderExecTimeout, 0, 3600))) Then
                             logMessage = Common.GetLogMessage("1008", FOLDER_EXECTIMEOUT + CStr(index + 1))
-                            JobLog.GetInstance().WriteErrorLog("", CStr(1008), logMessage, "")
+                            JobLog.GetInstance().WriteErrorLog("", "1008", logMessage, "")
                             isSetupOK = True
 
                             Exit For
                         End If
 
-                        If (Common.ChkEmptyValue(fInfo.FolderExecProgram.ToString())) AndAlso _
-                              (Not Common.ChkEmptyValue(fInfo.FolderNotify.ToString()) Or _
-                              Not Common.ChkformatValue(fInfo.FolderNotify.ToString())) Then
+                        If (Common.ChkEmptyValue(fInfo.FolderExecProgram)) AndAlso _
+                              (Not Common.ChkEmptyValue(fInfo.FolderNotify) Or _
+                              Not Common.ChkformatValue(fInfo.FolderNotify)) Then
 
                             logMessage = Common.GetLogMessage("1008", FOLDER_NOTIFY + CStr(index + 1))
-                            JobLog.GetInstance().WriteErrorLog("", CStr(1008), logMessage, "")
+                            JobLog.GetInstance().WriteErrorLog("", "1008", logMessage, "")
                             isSetupOK = True
 
                             Exit For
@@ -1684,7 +1684,7 @@ Public Class SetupFile
         Catch ex As Exception
             logMessage = Common.GetLogMessage("1008", logMessage)
 
-            JobLog.GetInstance().WriteErrorLog("", CStr(1008), logMessage, ex.Message)
+            JobLog.GetInstance().WriteErrorLog("", "1008", logMessage, ex.Message)
             Return False
         End Try
         Return True
