@@ -1483,11 +1483,11 @@ Public Class SetupFile
         Dim logMessage As String = ""
 
         Dim index As Integer
-        Dim isSetupOK As Boolean
+        Dim isSetupError As Boolean
         Dim programPath As String
 
         Try
-            isSetupOK = False
+            isSetupError = False
             index = 0
             programPath = ""
             For Each fInfo As FolderInfo In arrFolderInfo
@@ -1499,9 +1499,7 @@ Public Class SetupFile
                     If (Not Common.ChkEmptyValue(fInfo.FolderFromPath)) Then
                         logMessage = Common.GetLogMessage("1008", FOLDER_FROM_PATH + CStr(index + 1))
                         JobLog.GetInstance().WriteErrorLog("", "1008", logMessage, "フォルダ名が空です")
-                        ' Setting isSetupOK to True marks a failure, and the function returns
-                        ' False after the loop.
-                        isSetupOK = True
+                        isSetupError = True
 
                         Exit For
                     End If
@@ -1517,7 +1515,7 @@ Public Class SetupFile
                             logMessage = Common.GetLogMessage("1008", FOLDER_FROM_PATH + CStr(index + 1))
                             JobLog.GetInstance().WriteErrorLog("", "1008", logMessage, "指定されたフォルダが見つかりません")
 
-                            isSetupOK = True
+                            isSetupError = True
                             errorFolderPath = fInfo.FolderFromPath
                             Exit For
                         End If
@@ -1528,7 +1526,7 @@ Public Class SetupFile
                     Not Common.ChkformatValue(fInfo.FolderEnabled)) Then
                         logMessage = Common.GetLogMessage("1008", FOLDER_ENABLED + CStr(index + 1))
                         JobLog.GetInstance().WriteErrorLog("", "1008", logMessage, "")
-                        isSetupOK = True
+                        isSetupError = True
 
                         Exit For
                     End If
@@ -1548,7 +1546,7 @@ Public Class SetupFile
                     Not System.IO.File.Exists(programPath) Then
                         logMessage = Common.GetLogMessage("1008", FOLDER_EXECPROGRAM + CStr(index + 1))
                         JobLog.GetInstance().WriteErrorLog("", "1008", logMessage, "")
-                        isSetupOK = True
+                        isSetupError = True
 
                         Exit For
                     End If
@@ -1560,7 +1558,7 @@ Public Class SetupFile
                     Not Common.ChkformatValue(fInfo.FolderExecWait)) Then
                         logMessage = Common.GetLogMessage("1008", FOLDER_EXECWAIT + CStr(index + 1))
                         JobLog.GetInstance().WriteErrorLog("", "1008", logMessage, "")
-                        isSetupOK = True
+                        isSetupError = True
 
                         Exit For
                     End If
@@ -1570,7 +1568,7 @@ Public Class SetupFile
                     Not Common.ChkformatNumerical(fInfo.FolderExecTimeout, 0, 3600))) Then
                         logMessage = Common.GetLogMessage("1008", FOLDER_EXECTIMEOUT + CStr(index + 1))
                         JobLog.GetInstance().WriteErrorLog("", "1008", logMessage, "")
-                        isSetupOK = True
+                        isSetupError = True
 
                         Exit For
                     End If
@@ -1581,7 +1579,7 @@ Public Class SetupFile
                         Not Common.ChkformatValue(fInfo.FolderNotify)) Then
                             logMessage = Common.GetLogMessage("1008", FOLDER_NOTIFY + CStr(index + 1))
                             JobLog.GetInstance().WriteErrorLog("", "1008", logMessage, "")
-                            isSetupOK = True
+                            isSetupError = True
 
                             Exit For
                         End If
@@ -1604,7 +1602,7 @@ Public Class SetupFile
                                 logMessage = Common.GetLogMessage("1008", FOLDER_FROM_PATH + CStr(index + 1))
                                 JobLog.GetInstance().WriteErrorLog("", "1008", logMessage, "指定されたフォルダが見つかりません")
 
-                                isSetupOK = True
+                                isSetupError = True
                                 errorFolderPath = fInfo.FolderFromPath
                                 Exit For
                             End If
@@ -1620,7 +1618,7 @@ Public Class SetupFile
                         Not Common.ChkformatValue(fInfo.FolderEnabled)) Then
                             logMessage = Common.GetLogMessage("1008", FOLDER_ENABLED + CStr(index + 1))
                             JobLog.GetInstance().WriteErrorLog("", "1008", logMessage, "")
-                            isSetupOK = True
+                            isSetupError = True
 
                             Exit For
                         End If
@@ -1635,7 +1633,7 @@ Public Class SetupFile
                         Not System.IO.File.Exists(programPath) Then
                             logMessage = Common.GetLogMessage("1008", FOLDER_EXECPROGRAM + CStr(index + 1))
                             JobLog.GetInstance().WriteErrorLog("", "1008", logMessage, "")
-                            isSetupOK = True
+                            isSetupError = True
 
                             Exit For
                         End If
@@ -1645,7 +1643,7 @@ Public Class SetupFile
                         Not Common.ChkformatValue(fInfo.FolderExecWait)) Then
                             logMessage = Common.GetLogMessage("1008", FOLDER_EXECWAIT + CStr(index + 1))
                             JobLog.GetInstance().WriteErrorLog("", "1008", logMessage, "")
-                            isSetupOK = True
+                            isSetupError = True
 
                             Exit For
                         End If
@@ -1655,7 +1653,7 @@ Public Class SetupFile
                         Not Common.ChkformatNumerical(fInfo.FolderExecTimeout, 0, 3600))) Then
                             logMessage = Common.GetLogMessage("1008", FOLDER_EXECTIMEOUT + CStr(index + 1))
                             JobLog.GetInstance().WriteErrorLog("", "1008", logMessage, "")
-                            isSetupOK = True
+                            isSetupError = True
 
                             Exit For
                         End If
@@ -1666,7 +1664,7 @@ Public Class SetupFile
 
                             logMessage = Common.GetLogMessage("1008", FOLDER_NOTIFY + CStr(index + 1))
                             JobLog.GetInstance().WriteErrorLog("", "1008", logMessage, "")
-                            isSetupOK = True
+                            isSetupError = True
 
                             Exit For
 
@@ -1677,7 +1675,7 @@ Public Class SetupFile
                 index = index + 1
             Next
 
-            If isSetupOK = True Then
+            If isSetupError = True Then
                 Return False
             End If
 
