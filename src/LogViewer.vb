@@ -64,10 +64,9 @@ Public Class LogViewer
     ''' <value></value>
     ''' <returns>格納通知履歴画面の非表示:True or 表示:False</returns>
     ''' <remarks></remarks>
-    Public Shared ReadOnly Property isLogViewerDisp() As Boolean
+    Public Shared ReadOnly Property isLogViewerClosed() As Boolean
         Get
-            ' The return value is inverted from what the name suggests: True means there is no
-            ' live instance.
+            ' True means there is no live instance.
             If logDisp Is Nothing OrElse logDisp.IsDisposed Then
                 Return True
             End If

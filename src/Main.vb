@@ -918,7 +918,7 @@ Public Class Main
     Private Sub CnISNStart_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CnISNStart.Click
         Try
             '環境設定画面が表示されている場合は実行しない 2007/8/06
-            If SetUp.isSetUpDisp Or CnISNStart.Checked = False Then
+            If SetUp.isSetUpClosed Or CnISNStart.Checked = False Then
                 CnISNStart.Checked = True
                 CnISNStop.Checked = False
 
@@ -959,7 +959,7 @@ Public Class Main
     Private Sub CnISNStop_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CnISNStop.Click
         Try
             '環境設定画面が表示されている場合は実行しない 2008/08/06
-            If SetUp.isSetUpDisp Or CnISNStop.Checked = False Then
+            If SetUp.isSetUpClosed Or CnISNStop.Checked = False Then
                 CnISNStart.Checked = False
                 CnISNStop.Checked = True
                 ''トレースログ出力　
@@ -993,7 +993,7 @@ Public Class Main
 
         Try
             'ログダイアログ表示じゃない時
-            If LogViewer.isLogViewerDisp Then
+            If LogViewer.isLogViewerClosed Then
                 'トレースログ出力
                 JobLog.GetInstance().WriteTraceLog("", "", "格納通知ログ表示画面を表示します。", "(CnShowLog_Click)")
 
@@ -1005,7 +1005,7 @@ Public Class Main
                 'ログファイル出力
                 JobLog.GetInstance().WriteTraceLog("", "", "格納通知ログ表示画面を閉じます。", "(CnShowLog_Click)")
             Else
-                ' When LogViewer.isLogViewerDisp is False, the existing viewer is brought forward
+                ' When LogViewer.isLogViewerClosed is False, the existing viewer is brought forward
                 ' and its list reloaded instead of opening another.
                 LogViewer.ViewLogViewerDisp.Activate()
                 ' ログ一覧表示
@@ -1042,7 +1042,7 @@ Public Class Main
 
         Try
             ''二重起動判定
-            If SetUp.isSetUpDisp Then
+            If SetUp.isSetUpClosed Then
                 'トレースログ出力
                 JobLog.GetInstance().WriteTraceLog("", "", "環境設定画面を表示します。", "(CnOption_Click)")
                 ContextMainMenu.Enabled = False
@@ -1096,7 +1096,7 @@ Public Class Main
     Private Sub CnVersion_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CnVersion.Click
 
         Try ''二重起動判定
-            If Version.isVersionDisp Then
+            If Version.isVersionClosed Then
                 ''トレースログ出力
                 JobLog.GetInstance().WriteTraceLog("", "", "バージョン情報画面を表示します。", "(CnShowLog_Click)")
 
@@ -1242,7 +1242,7 @@ Public Class Main
     Private Sub MainIcon_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles MainIcon.DoubleClick
         Try
             'ログダイアログ表示じゃない時
-            If LogViewer.isLogViewerDisp Then
+            If LogViewer.isLogViewerClosed Then
                 'トレースログ出力
                 JobLog.GetInstance().WriteTraceLog("", "", "格納通知ログ表示画面を表示します。", "(CnShowLog_Click)")
 
@@ -1597,13 +1597,13 @@ Public Class Main
     Private Sub RefreshLogDialog()
         Try
             ' Marshalled to the UI thread. Only LogViewer.flgRefresh is set here, and only while
-            ' LogViewer.isLogViewerDisp is False.
+            ' LogViewer.isLogViewerClosed is False.
             If Me.InvokeRequired Then
                 Dim d As New RefreshLogDialogDelegate(AddressOf RefreshLogDialog)
                 Me.Invoke(d)
             Else
                 'メインダイアログ以外を表示中の場合はリフレッシュフラグを立てる 2008/7/2
-                If LogViewer.isLogViewerDisp = False Then
+                If LogViewer.isLogViewerClosed = False Then
                     '2008/6/24
                     LogViewer.flgRefresh = True
                 End If

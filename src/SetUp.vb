@@ -26,7 +26,7 @@ Public Class SetUp
             Return setDisp
         End Get
     End Property
-    Public Overloads Shared ReadOnly Property isSetUpDisp() As Boolean
+    Public Overloads Shared ReadOnly Property isSetUpClosed() As Boolean
         Get
             ' True means there is no live instance, so ViewSetUpDisp would create a new form.
             If setDisp Is Nothing OrElse setDisp.IsDisposed Then

@@ -23,12 +23,12 @@ Public Class Version
         End Get
     End Property
     '******************************************************************************
-    ' 関数名 : isVersionDisp
+    ' 関数名 : isVersionClosed
     ' 機能：バージョンダイアログがすでに開かれているか検証
     ' 戻り値：なし
     ' 備考：なし
     '******************************************************************************
-    Public Shared ReadOnly Property isVersionDisp() As Boolean
+    Public Shared ReadOnly Property isVersionClosed() As Boolean
         Get
             ' True means no live dialog exists and a new one may be opened. False means one is
             ' already open.

@@ -120,7 +120,7 @@ Public Class MainFormTests
         Dim running = StartMain()
         Try
             running.Click(Function() running.Form.CnShowLog)
-            Assert.True(WaitFor(Function() Not LogViewer.isLogViewerDisp, 10))
+            Assert.True(WaitFor(Function() Not LogViewer.isLogViewerClosed, 10))
             Dim viewer = LogViewer.ViewLogViewerDisp
             File.WriteAllText(Path.Combine(watched, "届いた.pdf"), "stored")
             Assert.True(WaitFor(Function() running.OnUi(Function() viewer.lvwLogList.Items.Cast(Of ListViewItem).
