@@ -492,7 +492,7 @@ Public Class JobLog
             End If
 
             ' ログ文字列を追加
-            If Me.WiteFile(logFilePath, logLine) = False Then
+            If Me.WriteFile(logFilePath, logLine) = False Then
                 Return -4
             End If
 
@@ -522,7 +522,7 @@ Public Class JobLog
 
             ' StringBuilder設定
             buf = New StringBuilder("")
-            buf.Append(Date.Now.ToString("yyyy/MM/dd HH:mm:ss").ToString())
+            buf.Append(Date.Now.ToString("yyyy/MM/dd HH:mm:ss"))
             buf.Append(",")
             buf.Append(fileName.ToString())
             buf.Append(",")
@@ -549,7 +549,7 @@ Public Class JobLog
     ''' <param name="fileValue">書き込み内容</param>
     ''' <returns>是非</returns>
     ''' <remarks></remarks>
-    Private Function WiteFile(ByVal filePath As String, _
+    Private Function WriteFile(ByVal filePath As String, _
                               ByVal fileValue As String) As Boolean
 
 
@@ -564,7 +564,7 @@ Public Class JobLog
         Catch ex As Exception
 
             Me.ErrorFile = filePath
-            Me.ErrorInfo = "(witeFile)" & ex.Message
+            Me.ErrorInfo = "(writeFile)" & ex.Message
             Return False
         End Try
 
@@ -583,7 +583,7 @@ Public Class JobLog
         Catch ex As Exception
 
             Me.ErrorFile = filePath
-            Me.ErrorInfo = "(witeFile)" & ex.Message
+            Me.ErrorInfo = "(writeFile)" & ex.Message
             Return False
         Finally
             If Not IsNothing(sw) Then

@@ -101,12 +101,12 @@ Public Class NotifyLog
         ' Fractional text passes IsNumeric and is rounded by CInt.
         Try
             '****************************************
-            'ＳＴＥＰ０１．初期処理
+            '初期処理
             '****************************************
             'エラー情報をクリア
             Call ClearErrInfo()
             '****************************************
-            'ＳＴＥＰ０２．引数チェック
+            '引数チェック
             '****************************************
             '保存フォルダー検索
             If Directory.Exists(folder) = False Then
@@ -137,7 +137,7 @@ SetDefault:
             Me.NotifyLogSaving = CInt(saving)
 SetEnd:
             '****************************************
-            'ＳＴＥＰ０３．ログ保存フォルダー作成
+            'ログ保存フォルダー作成
             '****************************************
             Dim retCode As Integer
             retCode = InitLogFile()
@@ -244,7 +244,7 @@ SetEnd:
             '**************************************************
             'ファイル入力
             '**************************************************
-            If Not (Me.WiteFile(logPath, logValue)) Then Return -4
+            If Not (Me.WriteFile(logPath, logValue)) Then Return -4
 
             Return 0
 
@@ -290,8 +290,7 @@ SetEnd:
     '------------------------------------------------------------------------------
     Private Function DeleteLog() As Boolean
 
-        Dim FILE_NAME_LEN As Integer
-        Dim START_DATE_NO As Integer
+        Dim datePos As Integer
         Dim astrLogFiles As String()
         Dim strLogFile As String
         Dim strChkTarget As String
@@ -310,15 +309,14 @@ SetEnd:
 
                 ' The date starts right after folder, separator and "ISN_Notify_" (11 chars). With
                 ' a 10-char folder the date begins at index 22.
-                FILE_NAME_LEN = strLogFile.Length - Path.GetFileName(strLogFile).Length + NOTIFY_TOP_NAME.Length
-                START_DATE_NO = FILE_NAME_LEN
+                datePos = strLogFile.Length - Path.GetFileName(strLogFile).Length + NOTIFY_TOP_NAME.Length
 
                 ' The 12 is 8 date digits plus ".log". Other files matching the wider search
                 ' pattern differ in length and are skipped, and so are 8-char parts rejected by
                 ' Common.ChkDate.
-                If strLogFile.Length.Equals(FILE_NAME_LEN + 12) Then
+                If strLogFile.Length.Equals(datePos + 12) Then
                     '該当するログファイルの日付を取得
-                    strChkTarget = strLogFile.Substring(START_DATE_NO, 8)
+                    strChkTarget = strLogFile.Substring(datePos, 8)
 
                     '取得した日付の妥当性チェック
                     If Common.ChkDate(strChkTarget) Then
@@ -414,7 +412,7 @@ SetEnd:
             logValue = New StringBuilder("")
             ' In a custom format "/" becomes the current culture's date separator. Names are not
             ' quoted, so a comma in either name adds a field.
-            logValue.Append(DateTime.Now.ToString("yyyy/MM/dd HH:mm:ss").ToString())
+            logValue.Append(DateTime.Now.ToString("yyyy/MM/dd HH:mm:ss"))
             logValue.Append(",")
             logValue.Append(folderName.ToString)
             logValue.Append(",")
@@ -434,7 +432,7 @@ SetEnd:
     '　戻値：true :正常
     '　　　：false:異常
     '------------------------------------------------------------------------------
-    Private Function WiteFile(ByVal filePath As String, ByVal fileValue As String) As Boolean
+    Private Function WriteFile(ByVal filePath As String, ByVal fileValue As String) As Boolean
 
         ' OpenWrite opens at position 0 without truncating, so the seek to the end is what makes
         ' this an append.
@@ -449,7 +447,7 @@ SetEnd:
             fs = File.OpenWrite(filePath)
         Catch ex As Exception
             Me.NotifyErrorFile = filePath
-            Me.NotifyErrorInfo = "(witeFile)" & ex.Message
+            Me.NotifyErrorInfo = "(writeFile)" & ex.Message
             Return False
         End Try
 
@@ -471,7 +469,7 @@ SetEnd:
 
         Catch ex As Exception
             Me.NotifyErrorFile = filePath
-            Me.NotifyErrorInfo = "(witeFile)" & ex.Message
+            Me.NotifyErrorInfo = "(writeFile)" & ex.Message
             Return False
 
         Finally
