@@ -16,7 +16,7 @@ Public Class ExecProgram
 	Private strCon As String
 	Private strAdj As String
 
-#Region " 1.プロパティ "
+#Region " プロパティ "
 
     ''' <summary>実行エラー情報</summary>
     Private valueExecErrorInfo As String
