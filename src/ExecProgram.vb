@@ -90,24 +90,24 @@ Public Class ExecProgram
             ' Every "%s" is replaced by the file path. Without one, the file path is not passed to
             ' the program.
             If fInfo.FolderExecProgram.Contains("%s") = True Then
-                Me.execInfo = fInfo.FolderExecProgram.Replace("%s", CStr(filePath))
+                Me.execInfo = fInfo.FolderExecProgram.Replace("%s", filePath)
             Else
-                Me.execInfo = fInfo.FolderExecProgram.ToString()
+                Me.execInfo = fInfo.FolderExecProgram
             End If
 
             ' 実行コマンドライン分解
             Me.execInfo = Me.execInfo.Trim()
             Me.execInfo = Me.execInfo.Trim(""""c)
             strCutFileName = Split(Me.execInfo, """")
-            Me.execPath = strCutFileName(0).ToString()
+            Me.execPath = strCutFileName(0)
             Me.strCon = ""
 
             For i_cont = 1 To strCutFileName.Length - 1
                 If strCutFileName(i_cont).Length = 0 Then
                     Me.strCon = Me.strCon + Space(1)
                 Else
-                    Me.strAdj = strCutFileName(i_cont).ToString().Trim()
-                    If Me.strAdj.Trim().Length = 0 Then
+                    Me.strAdj = strCutFileName(i_cont).Trim()
+                    If Me.strAdj.Length = 0 Then
 
                     Else
                         Me.strCon = Me.strCon + """" + Me.strAdj + """"
@@ -124,10 +124,8 @@ Public Class ExecProgram
                 Return -2
             End If
 
-            proc = Nothing
             proc = System.Diagnostics.Process.Start(Me.execPath, Me.strCon)
 
-            strExecWait = Nothing
             ' FolderExecWait is compared case-insensitively. A Nothing value throws here and
             ' returns -9 after the program has already started; Catch releases its handle.
             strExecWait = LCase(fInfo.FolderExecWait.ToString())
