@@ -130,7 +130,7 @@ Public Class Common
 			End If
 
 			'範囲チェック
-			Dim intValue As Integer = Convert.ToInt32(value.ToString)
+			Dim intValue As Integer = Convert.ToInt32(value)
 
 			' Bounds are inclusive: with 1 and 30, "1" and "30" pass and "0" fails. Strings that
 			' IsNumeric accepts but Convert.ToInt32 rejects, such as "1.5", throw and return
@@ -188,10 +188,10 @@ Public Class Common
 			' case. Spaces are not trimmed, so "pdf, tiff" fails, and a trailing comma yields an
 			' empty item that fails. "all" may be combined with other items.
 			For i As Integer = 0 To arr.Length - 1
-				If Not String.Compare(arr(i).ToString, "all") = 0 _
-					And Not String.Compare(arr(i).ToString, "pdf") = 0 _
-						And Not String.Compare(arr(i).ToString, "tiff") = 0 _
-							And Not String.Compare(arr(i).ToString, "jpeg") = 0 Then
+				If Not String.Compare(arr(i), "all") = 0 _
+					And Not String.Compare(arr(i), "pdf") = 0 _
+						And Not String.Compare(arr(i), "tiff") = 0 _
+							And Not String.Compare(arr(i), "jpeg") = 0 Then
 					Return False
 				End If
 			Next i
@@ -807,7 +807,6 @@ Public Class Common
 	''' <param name="stReplace">置き換え文字列</param>
 	Public Shared Function replaceString(ByRef balloontiptext As String, ByVal overNum As Integer, ByVal stReplace As String) As Boolean
 		Try
-			Dim arr() As String = Split(balloontiptext, Environment.NewLine)
 			' Text no longer than overNum characters is left unchanged. Longer text is cut to its
 			' first overNum characters, which may split a line in the middle.
 			If balloontiptext.Length > overNum Then
@@ -819,11 +818,11 @@ Public Class Common
 					Dim line As String = sr.ReadLine()
 					ar.Add(line)
 				End While
-				Dim cuLenght As Integer = 0
+				Dim cutLength As Integer = 0
 				'後ろから最終行まで読み込み
 				For i As Integer = ar.Count - 1 To 0 Step -1
-					cuLenght += ar(i).ToString.Length
-					If cuLenght >= stReplace.Length Then
+					cutLength += ar(i).ToString.Length
+					If cutLength >= stReplace.Length Then
 						ar(i) = stReplace
 						Exit For
 					Else
@@ -832,15 +831,15 @@ Public Class Common
 				Next
 				' Rebuilds the text with CRLF between lines and none before the first.
 				balloontiptext = ""
-				Dim cunt As Integer = 0
+				Dim lineCount As Integer = 0
 				For Each buf As String In ar
 					'最初の通知ならそのままとする
-					If cunt = 0 Then
+					If lineCount = 0 Then
 						balloontiptext = balloontiptext & buf
 					Else
 						balloontiptext = balloontiptext & Environment.NewLine & buf
 					End If
-					cunt = cunt + 1
+					lineCount = lineCount + 1
 				Next
 
 			End If
