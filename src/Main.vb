@@ -430,15 +430,11 @@ Public Class Main
     Private Function IsNotifyFile(ByVal filePath As String) As Boolean
 
         Try
-            Dim ret As Boolean = False
-
             ' The type check runs before the notified lookup, so files of other types never enter
             ' htNotifiedFile.
-            ret = IsFileType(filePath)
-
             ' チェック結果：False（通知対象外ファイル）の場合
-            If ret = False Then
-                Return ret
+            If IsFileType(filePath) = False Then
+                Return False
             End If
 
             ' 通知済み判定
@@ -536,15 +532,8 @@ Public Class Main
     Private Function IsNotified(ByVal filePath As String) As Boolean
 
         Try
-            Dim ret As Boolean = False
-
             ' 通知ファイルリストにパスが存在するか判定する
-            If htNotifiedFile.ContainsKey(filePath) = True Then
-                ret = True
-                Return ret
-            End If
-
-            Return ret
+            Return htNotifiedFile.ContainsKey(filePath)
 
         Catch ex As Exception
             ErrorProcess(filePath, "9999", Common.GetLogMessage("9999"), "(IsNotified)" & ex.Message)
@@ -581,11 +570,11 @@ Public Class Main
                 Dim exec As New ExecProgram()
                 iRet = exec.Execute(fInfo, filePath)
                 ' Any nonzero result fails the whole notification and, through the caller, stops
-                ' monitoring. -4 means the program was not found. -9 is a system error with detail
-                ' in ExecErrorInfo. Anything else is reported as a launch failure.
+                ' monitoring. -4 means the wait for the program timed out. -9 is a system error with
+                ' detail in ExecErrorInfo. Anything else is reported as a launch failure.
                 If (iRet <> 0) Then
                     If (iRet = -4) Then
-                        ErrorProcess("", "1009", Common.GetLogMessage("1009", fInfo.FolderExecProgram), "")  '指定された外部プログラムが見つかりません「%S」 指定されたファイルパスを含む外部プログラムのファイル名を再確認してください。
+                        ErrorProcess("", "1009", Common.GetLogMessage("1009", fInfo.FolderExecProgram), "")  '外部プログラムの起動でタイムアウトが発生しました「%S」
                     ElseIf (iRet = -9) Then
                         ErrorProcess(filePath, "9999", Common.GetLogMessage("9999"), exec.ExecErrorInfo)  'システムエラーが発生しました。管理者に問い合わせてください。
                     Else
@@ -730,9 +719,9 @@ Public Class Main
                 ' The list is walked backwards so removals do not skip items. Emptied folders are
                 ' removed afterwards for the same enumeration reason as in DeleteNotified.
                 For idx As Integer = al.Count - 1 To 0 Step -1
-                    Dim practicallyPath As String = al(idx)
-                    If System.IO.File.Exists(practicallyPath) = False Then
-                        al.Remove(practicallyPath)
+                    Dim filePath As String = al(idx)
+                    If System.IO.File.Exists(filePath) = False Then
+                        al.Remove(filePath)
                     End If
                 Next
                 If al.Count <= 0 Then
@@ -778,10 +767,10 @@ Public Class Main
                     balloontiptext &= "件数：" & Common.getNotifyNum(htNotify) & "件" & System.Environment.NewLine
                     balloontiptext &= System.Environment.NewLine
                     Dim al As ArrayList = htNotify.Item(folderPath)
-                    For Each practicallyPath As String In al
+                    For Each filePath As String In al
                         ' Dir returns only the file name when the file exists and an empty string
                         ' when it is gone, so each line is a bare name.
-                        balloontiptext &= Dir(practicallyPath, FileAttribute.Normal) & System.Environment.NewLine
+                        balloontiptext &= Dir(filePath, FileAttribute.Normal) & System.Environment.NewLine
                     Next
                 Next
             Else
@@ -797,8 +786,8 @@ Public Class Main
                         Dim al As ArrayList = htNotify.Item(folderPath)
                         balloontiptext &= System.Environment.NewLine
                         balloontiptext &= folderPath & System.Environment.NewLine
-                        For Each practicallyPath As String In al
-                            balloontiptext &= Dir(practicallyPath, FileAttribute.Normal) & System.Environment.NewLine
+                        For Each filePath As String In al
+                            balloontiptext &= Dir(filePath, FileAttribute.Normal) & System.Environment.NewLine
                         Next
                     Next
                 End If
@@ -1276,7 +1265,7 @@ Public Class Main
     Private Sub MainIcon_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MainIcon.MouseMove
         Try
             ' ブロンバルヘルプをポップアップしないの場合、true設定があったら継続処理をする
-            If String.Compare(SetupFile.PopupNotify.ToString(), True.ToString(), True) = 0 Then
+            If String.Compare(SetupFile.PopupNotify.ToString(), "True", True) = 0 Then
                 If flgBalloonView = True Then
                     flgBalloonView = False
                     IconTimer.Enabled = False
@@ -1329,7 +1318,7 @@ Public Class Main
     Private Sub MainIcon_BalloonTipClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles MainIcon.BalloonTipClicked
 
         ' クリックで閉じないに設定があったらスキップする  2008/08/01
-        If String.Compare(SetupFile.PopupNotify.ToString(), True.ToString(), True) = 0 Then
+        If String.Compare(SetupFile.PopupNotify.ToString(), "True", True) = 0 Then
             ' ローカルワークフォルダーにunion処理中で且つクリックで閉じるない場合、トレイアイコンとバルーンを点滅にさせる
             If flgBalloonView = True _
                 AndAlso flgObserveStatus = False Then
@@ -1362,7 +1351,7 @@ Public Class Main
     ''' </history>
     Private Sub MainIcon_BalloonTipClosed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MainIcon.BalloonTipClosed
         ' クリックで閉じないに設定があったらスキップする  2008/08/01
-        If String.Compare(SetupFile.PopupNotify.ToString(), True.ToString(), True) = 0 Then
+        If String.Compare(SetupFile.PopupNotify.ToString(), "True", True) = 0 Then
             ' ローカルワークフォルダーにunion処理中で且つクリックで閉じるない場合、トレイアイコンとバルーンを点滅にさせる
             If flgBalloonView = True _
                 AndAlso flgObserveStatus = False Then
