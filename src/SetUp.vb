@@ -155,7 +155,7 @@ Public Class SetUp
         Dim folderInfoNew As FolderInfo
         Dim blnResult As Boolean
         Dim i As Integer
-        Dim setcFolderInfo As FolderInfo
+        Dim folderInfoSlot As FolderInfo
 
         Try
             'フォルダ設定画面の起動
@@ -190,9 +190,9 @@ Public Class SetUp
 
                 '空欄があいていればそこに追加する（最大数内）
                 For i = 0 To arrFolderList.Count - 1
-                    setcFolderInfo = CType(arrFolderList.Item(i), FolderInfo)
+                    folderInfoSlot = CType(arrFolderList.Item(i), FolderInfo)
 
-                    If String.IsNullOrEmpty(setcFolderInfo.FolderFromPath) Then
+                    If String.IsNullOrEmpty(folderInfoSlot.FolderFromPath) Then
                         arrFolderList.Item(i) = folderInfoNew
                         blnResult = True
                         Exit For
@@ -242,8 +242,6 @@ Public Class SetUp
                 Call Common.GetMessage("Wmsg_0003", "")
                 Exit Try
             End If
-
-            selIndex = 0
 
             ' The row's Tag holds its arrFolderList index; SetFolder compares against the row index.
             selIndex = CInt(lvwFolderList.SelectedItems(0).Tag)
@@ -310,8 +308,6 @@ Public Class SetUp
             dgRet = Common.GetMessage("Amsg_0002", "")
 
             If dgRet.Equals(DialogResult.Yes) Then
-
-                selIndex = 0
 
                 selIndex = CInt(lvwFolderList.SelectedItems(0).Tag)
 
@@ -421,7 +417,7 @@ Public Class SetUp
             ' enabled state of the sound controls in line with the loaded values.
             Call SelectAlartSound()
 
-            Call SelectErorSound()
+            Call SelectErrorSound()
 
             'トレースログ
             JobLog.GetInstance.WriteTraceLog("", "", "設定ファイル内容の取得終了", "(Initialize)")
@@ -601,7 +597,7 @@ Public Class SetUp
     ''' <remarks></remarks>
     Private Sub cbErrorSound_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbErrorSound.CheckedChanged
         Try
-            Call SelectErorSound()
+            Call SelectErrorSound()
 
         Catch ex As Exception
         End Try
@@ -611,7 +607,7 @@ Public Class SetUp
     ''' エラー通知でのサウンドを使用するのチェック有無
     ''' </summary>
     ''' <remarks></remarks>
-    Private Sub SelectErorSound()
+    Private Sub SelectErrorSound()
         Try
             If cbErrorSound.Checked Then
                 opSystemBeepEr.Enabled = True
@@ -624,7 +620,7 @@ Public Class SetUp
                 btSoundFilePathEr.Enabled = False
             End If
         Catch ex As Exception
-            Call GetSystemError("SelectErorSound", ex)
+            Call GetSystemError("SelectErrorSound", ex)
         End Try
     End Sub
 
@@ -840,7 +836,6 @@ Public Class SetUp
                     Return False
                 End If
 
-                fInfo = Nothing
                 ' The row's Tag holds its arrFolderList index, since rows for empty paths are skipped.
                 fInfo = CType(arrFolderList.Item(CInt(folder.Tag)), FolderInfo)
 
@@ -1030,27 +1025,27 @@ Public Class SetUp
                                    strKey As String,
                                    strValue As String,
                                    strComment As String) As Boolean
-        Dim strSettingItems As String
+        Dim strNumberedKey As String
         Try
 
             ' Keys are numbered from 1 while index is zero-based, so key "X" with index 2 becomes
             ' "X3".
-            strSettingItems = String.Format("{0}{1}", strKey, (index + 1).ToString)
+            strNumberedKey = String.Format("{0}{1}", strKey, (index + 1).ToString)
 
             '一旦該当処理がすでにある場合
             If sFile.GetFolderCount > index Then
 
                 '指定項目書き込み
-                If Not sFile.WriteConfigFile("", strSettingItems, strValue) Then
+                If Not sFile.WriteConfigFile("", strNumberedKey, strValue) Then
 
-                    Call Common.GetMessage("Emsg_0011", strSettingItems)
+                    Call Common.GetMessage("Emsg_0011", strNumberedKey)
 
                     Return False
 
                 End If
             Else
-                If Not sFile.AppendConfigFile(strSettingItems, strValue, strComment) Then
-                    Call Common.GetMessage("Emsg_0011", strSettingItems)
+                If Not sFile.AppendConfigFile(strNumberedKey, strValue, strComment) Then
+                    Call Common.GetMessage("Emsg_0011", strNumberedKey)
                     Return False
                 End If
             End If
