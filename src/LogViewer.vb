@@ -204,7 +204,7 @@ Public Class LogViewer
             Do
 
                 'ログファイル文字列
-                Dim strLogFileBase As String
+                Dim strNextDay As String
                 Dim strLogFile As String
                 strLogFile = ""
                 strLogFile = strLogFile & strLogFolder
@@ -227,15 +227,15 @@ Public Class LogViewer
                 End If
 
                 'Addday
-                strLogFileBase = AddDateString(strProcDay)
+                strNextDay = AddDateString(strProcDay)
                 ' An empty result means the date could not be advanced, so the loop stops instead
                 ' of repeating the same day forever.
-                If String.IsNullOrEmpty(strLogFileBase) Then
+                If String.IsNullOrEmpty(strNextDay) Then
                 Else
-                    strProcDay = strLogFileBase
+                    strProcDay = strNextDay
                     ' Plain string comparison gives date order only because both sides are
                     ' fixed-width YYYYMMDD built with zero padding.
-                    If (String.Compare(strLogFileBase, strToDay) <= 0) Then
+                    If (String.Compare(strNextDay, strToDay) <= 0) Then
                         Continue Do
                     End If
                 End If
@@ -262,7 +262,6 @@ Public Class LogViewer
     ''' <remarks>
     ''' </remarks>
     Private Function GetLogFileValue(ByVal strLogFile As String) As Integer
-        Dim CntLog As Integer = 0
         Dim objinfile As System.IO.StreamReader
         Dim strSetLine As String
 
@@ -298,7 +297,6 @@ Public Class LogViewer
                     ' 設定項目文字列分割エラーログ出力
                     JobLog.GetInstance.WriteErrorLog("", "2002", Common.GetLogMessage("2002", strSetLine), "")
                 End If
-                CntLog = CntLog + 1
             Loop While (strSetLine IsNot Nothing)
             Return -1
         Catch ex As Exception
@@ -392,13 +390,13 @@ Public Class LogViewer
         Try
 
             JobLog.GetInstance.WriteTraceLog("", "", "格納通知ログリスト表示：表示件数" & arrLogValue.Count.ToString & "件", "(SetLogList)")
-            Dim LvSubItems As ListViewItem
+            Dim lvwItem As ListViewItem
             For Each objLogData As LogData In arrLogValue
-                LvSubItems = New ListViewItem()
-                LvSubItems.Text = objLogData.NotifyDate
-                LvSubItems.SubItems.Add(objLogData.FolderName)
-                LvSubItems.SubItems.Add(objLogData.FileName)
-                Me.lvwLogList.Items.Add(LvSubItems)
+                lvwItem = New ListViewItem()
+                lvwItem.Text = objLogData.NotifyDate
+                lvwItem.SubItems.Add(objLogData.FolderName)
+                lvwItem.SubItems.Add(objLogData.FileName)
+                Me.lvwLogList.Items.Add(lvwItem)
             Next
             Return True
 
@@ -505,7 +503,7 @@ Public Class LogViewer
     End Sub
 
     ' 前回ソートした列
-    Dim flgPrevSortColumn As Integer = -1
+    Dim prevSortColumn As Integer = -1
 
     ''' <summary>
     ''' 表示期間のTo,From操作中の誤動作を防ぐ
@@ -632,7 +630,7 @@ Public Class LogViewer
             '--------------------------------------------------------------
             ' リストのソート
             '--------------------------------------------------------------
-            If Me.flgPrevSortColumn = e.Column Then
+            If Me.prevSortColumn = e.Column Then
                 ' 同じヘッダーがクリックされた場合は現在のソート順を反転させる
                 If (Me.lvwLogList.Sorting = System.Windows.Forms.SortOrder.Ascending) Then
                     Me.lvwLogList.Sorting = System.Windows.Forms.SortOrder.Descending
@@ -642,7 +640,7 @@ Public Class LogViewer
             Else
                 ' 違うヘッダーがクリックされた場合は昇順とする
                 Me.lvwLogList.Sorting = System.Windows.Forms.SortOrder.Ascending
-                Me.flgPrevSortColumn = e.Column
+                Me.prevSortColumn = e.Column
             End If
 
             ' Every column is compared as a string. The sorter receives the order chosen above.
