@@ -97,7 +97,7 @@ Public Class SetFolder
             If String.IsNullOrEmpty(rootPath) Then
                 fbd.RootFolder = Environment.SpecialFolder.Desktop
             Else
-                fbd.SelectedPath = rootPath.ToString
+                fbd.SelectedPath = rootPath
             End If
 
             '「新しいフォルダを作成する」ボタンの表示
@@ -108,7 +108,7 @@ Public Class SetFolder
             dlgResult = fbd.ShowDialog()
             If dlgResult.Equals(DialogResult.OK) Then
                 'OKボタンが押された時
-                textObj.Text = fbd.SelectedPath.ToString
+                textObj.Text = fbd.SelectedPath
             End If
 
         Catch ex As Exception
@@ -187,7 +187,7 @@ Public Class SetFolder
 
             ' MaxLength only limits typing; text set in code at load, such as the default or
             ' edited message, can exceed 128, so it is checked again here.
-            If Message.Length > 128 Then
+            If Message.Length > txMessage.MaxLength Then
                 Common.GetMessage("Wmsg_0004", "通知メッセージ")
                 Return
             End If
