@@ -63,10 +63,10 @@ Public Class Version
         Try
             'タイトル表示
             Dim AppTitle As String
-            AppTitle = My.Application.Info.Title.ToString + " (V" + My.Application.Info.Version.ToString + ")"
-            Me.txTitle.Text = AppTitle.ToString()
+            AppTitle = My.Application.Info.Title + " (V" + My.Application.Info.Version.ToString + ")"
+            Me.txTitle.Text = AppTitle
             'バージョン情報表示
-            Me.txCopyRight.Text = My.Application.Info.Copyright.ToString()
+            Me.txCopyRight.Text = My.Application.Info.Copyright
             'その他表示
             Me.TxAll.Text = "All Rights Reserved"
         Catch ex As Exception
