@@ -448,7 +448,6 @@ Public Class SetupFile
     ''' </summary>
     Private Function ReadXMLAttributes(ByVal lpKey As String, ByRef lpValue As String) As Boolean
 
-        Dim keyValue As String
         Dim appsettingsElement As XmlNode
         Dim childNode As XmlNode
 
@@ -459,21 +458,17 @@ Public Class SetupFile
             xmlDocument.Load(valueConfigFilePath)
 
             appsettingsElement = xmlDocument("configuration")("appSettings")
-            childNode = Nothing
 
-            For Each childNode In xmlDocument("configuration")("appSettings")
+            For Each childNode In appsettingsElement
 
                 ' Comment nodes inside appSettings are visited as well. Their name is #comment, so
                 ' only add elements reach the key comparison.
                 If childNode.Name.Equals("add") Then
 
-                    '結果に格納
-                    keyValue = lpKey
-
-                    If childNode.Attributes.GetNamedItem("key").Value = keyValue Then
+                    If childNode.Attributes.GetNamedItem("key").Value = lpKey Then
 
                         '値を返す
-                        lpValue = childNode.Attributes.GetNamedItem("value").InnerText.ToString()
+                        lpValue = childNode.Attributes.GetNamedItem("value").InnerText
 
                         '正常終了
                         Exit For
@@ -529,9 +524,8 @@ Public Class SetupFile
             xmlDoc.Load(valueConfigFilePath)
 
             appsettingsElement = xmlDoc("configuration")("appSettings")
-            childNode = Nothing
 
-            For Each childNode In xmlDoc("configuration")("appSettings")
+            For Each childNode In appsettingsElement
                 If childNode.Name.Equals("add") Then
                     ' Every add element with that key is updated, not just the first one that
                     ' reading would pick.
@@ -663,10 +657,9 @@ Public Class SetupFile
             writer.WriteStartElement("configuration")
             writer.WriteStartElement("appSettings")
 
-            i = 0
-            ' Ten slots are written regardless of MaxFolderCount. If the count is raised, the
-            ' higher slots are added later by ChkObserFolderKeyEmpty.
-            For i = 1 To 10 Step 1
+            ' Slots for the default folder count are written regardless of MaxFolderCount. If the
+            ' count is raised, the higher slots are added later by ChkObserFolderKeyEmpty.
+            For i = 1 To CInt(Constant.DEFAULT_MAX_FOLDER_COUNT)
                 If (i = 1) Then
                     AddXmlAttribute(writer, SetupFile.FOLDER_FROM_PATH + i.ToString(), Constant.DEFAULT_FOLDER_FROM_PATH, XML_FOLDER_FROM_PATH_MSG)
                 Else
@@ -674,7 +667,7 @@ Public Class SetupFile
                 End If
             Next
 
-            For i = 1 To 10 Step 1
+            For i = 1 To CInt(Constant.DEFAULT_MAX_FOLDER_COUNT)
                 If (i = 1) Then
                     AddXmlAttribute(writer, SetupFile.FOLDER_ENABLED + i.ToString(), Constant.DEFAULT_FOLDER_ENABLED, XML_MAX_FOLDER_ENABLED_MSG)
                 Else
@@ -682,7 +675,7 @@ Public Class SetupFile
                 End If
             Next
 
-            For i = 1 To 10 Step 1
+            For i = 1 To CInt(Constant.DEFAULT_MAX_FOLDER_COUNT)
                 If (i = 1) Then
                     AddXmlAttribute(writer, SetupFile.FOLDER_EXECPROGRAM + i.ToString(), Constant.DEFAULT_FOLDER_EXECPROGRAM, XML_FOLDER_EXECPROGRAM_MSG)
                 Else
@@ -690,7 +683,7 @@ Public Class SetupFile
                 End If
             Next
 
-            For i = 1 To 10 Step 1
+            For i = 1 To CInt(Constant.DEFAULT_MAX_FOLDER_COUNT)
                 If (i = 1) Then
                     AddXmlAttribute(writer, SetupFile.FOLDER_NOTIFY + i.ToString(), Constant.DEFAULT_FOLDER_NOTIFY, XML_FOLDER_NOTIFY_MSG)
                 Else
@@ -698,7 +691,7 @@ Public Class SetupFile
                 End If
             Next
 
-            For i = 1 To 10 Step 1
+            For i = 1 To CInt(Constant.DEFAULT_MAX_FOLDER_COUNT)
                 If (i = 1) Then
                     AddXmlAttribute(writer, SetupFile.FOLDER_MESSAGE + i.ToString(), Constant.DEFAULT_SPACE_MESSAGE, XML_FOLDER_MSG)
                 Else
@@ -706,7 +699,7 @@ Public Class SetupFile
                 End If
             Next
 
-            For i = 1 To 10 Step 1
+            For i = 1 To CInt(Constant.DEFAULT_MAX_FOLDER_COUNT)
                 If (i = 1) Then
                     AddXmlAttribute(writer, SetupFile.FOLDER_EXECWAIT + i.ToString(), Constant.DEFAULT_FOLDER_EXECWAIT, XML_FOLDER_EXECWAIT_MSG)
                 Else
@@ -714,7 +707,7 @@ Public Class SetupFile
                 End If
             Next
 
-            For i = 1 To 10 Step 1
+            For i = 1 To CInt(Constant.DEFAULT_MAX_FOLDER_COUNT)
                 If (i = 1) Then
                     AddXmlAttribute(writer, SetupFile.FOLDER_EXECTIMEOUT + i.ToString(), Constant.DEFAULT_FOLDER_EXECTIMEOUT, XML_FOLDER_EXECTIMEOUT_MSG)
                 Else
