@@ -293,7 +293,7 @@ Public Class JobLog
                         ' Files dated on or before today minus LogSaving are deleted. With 30,
                         ' today's file and the previous 29 remain. Comparing yyyyMMdd as numbers
                         ' orders like dates.
-                        datecode = Date.Now.AddDays(CDbl(Me.LogSaving * -1)).ToString("yyyyMMdd")
+                        datecode = Date.Now.AddDays(Me.LogSaving * -1).ToString("yyyyMMdd")
                         If Convert.ToDecimal(datecode) >= Convert.ToDecimal(fileDate) Then
                             ' 保存期間をオーバーしていたら消す
                             If Me.DeleteFile(logPath) = False Then
@@ -403,9 +403,7 @@ Public Class JobLog
             Me.ClearErrInfo()
 
             ' Error entries are written whatever LogLevel is.
-            Dim rtn As Integer = Me.WriteLog(fileName, msgCode, msg, msg2)
-
-            Return rtn
+            Return Me.WriteLog(fileName, msgCode, msg, msg2)
 
         Catch ex As Exception
             Me.ErrorInfo = "(WriteErrorLog)" & ex.Message
@@ -442,9 +440,7 @@ Public Class JobLog
                 Return 0
             End If
 
-            Dim rtn As Integer = Me.WriteLog(fileName, msgCode, msg, msg2)
-
-            Return rtn
+            Return Me.WriteLog(fileName, msgCode, msg, msg2)
 
         Catch ex As Exception
             Me.ErrorInfo = "(WriteErrorLog)" & ex.Message
